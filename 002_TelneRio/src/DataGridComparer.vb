@@ -379,7 +379,7 @@ Public Class DataGridComparer
 
         ' When ExtractTime returns False, dt becomes one fixed date, so every unreadable timestamp
         ' sorts as the same moment.
-        If GalveNiaClubDataBase.ExtractTime(dt, strTime) = False Then
+        If QuiQClubDataBase.ExtractTime(dt, strTime) = False Then
             'Something bad happened. Set time to min
             dt = New DateTime(2001, 1, 1)
         End If

@@ -204,7 +204,7 @@ Public MustInherit Class GridSort
 
         ' Unreadable timestamps become 1 Jan 2001, so they sort before any later time when
         ' ascending.
-        If Not GalveNiaClubDataBase.ExtractTime(sqlDateTime, strTime) Then
+        If Not QuiQClubDataBase.ExtractTime(sqlDateTime, strTime) Then
             sqlDateTime = New DateTime(2001, 1, 1)
         End If
 
@@ -381,7 +381,7 @@ Public Class HighlightMax
         Dim uploadTime As DateTime = Nothing
         ' An unreadable upload time becomes 1 Jan 2001, so HighlightMaxComparer places the
         ' entry after every later one.
-        If Not GalveNiaClubDataBase.ExtractTime(uploadTime, strUploadTime) Then
+        If Not QuiQClubDataBase.ExtractTime(uploadTime, strUploadTime) Then
             uploadTime = New DateTime(2001, 1, 1)
         End If
         dTime = uploadTime

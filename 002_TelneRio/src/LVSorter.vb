@@ -199,7 +199,7 @@ Public Class LVSorter
     Function GetDateTime(ByVal strTime As String) As DateTime
         Dim pTime As New DateTime
         Dim IsTrue As Boolean
-        IsTrue = GalveNiaClubDataBase.ExtractTime(pTime, strTime)
+        IsTrue = QuiQClubDataBase.ExtractTime(pTime, strTime)
         ' Text that ExtractTime cannot read becomes 1 Jan 2001, so it sorts as the oldest time.
         If Not IsTrue Then 'set it to an early date
             pTime = New DateTime(2001, 1, 1)

@@ -9,7 +9,7 @@ Imports Microsoft
 Imports System.IO.Ports
 Imports Microsoft.VisualBasic.FileIO
 Imports MySql.Data.MySqlClient
-Imports DeltaQ.Communications
+Imports TorvaNo.Communications
 Imports System.Text
 Partial Public Class MainDialog
     Inherits System.Windows.Forms.Form
@@ -49,7 +49,7 @@ Partial Public Class MainDialog
 
     End Sub
 
-    Private Sub GetSelectedAlg(ByVal status As DeltaQ.Communications.ChargerStatus, ByRef nAlgID As Integer, _
+    Private Sub GetSelectedAlg(ByVal status As TorvaNo.Communications.ChargerStatus, ByRef nAlgID As Integer, _
         ByRef nVerHi As Integer, ByRef nVerLo As Integer)
 
         Dim currentAlg As AlgorithmSlot
@@ -283,7 +283,7 @@ Partial Public Class MainDialog
                     ' The algorithm-setting system event is written only when low memory is valid
                     ' and the software major is 3 or higher. Otherwise the default is set without
                     ' a logged event.
-                    If CType(charger.Protocol, DeltaQ.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) _
+                    If CType(charger.Protocol, TorvaNo.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) _
                         AndAlso charger.Software.Major >= 3 Then
                         Dim nAlgId As Integer
                         Dim nVerHi As Integer
@@ -391,7 +391,7 @@ Partial Public Class MainDialog
             ' And evaluates both sides, so IsLowMemoryValid is always queried. User mode gets the
             ' summary only when the major version is exactly 3, whereas non-User modes always see
             ' the grids.
-            If (CType(charger.Protocol, DeltaQ.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) And charger.Software.Major = 3) _
+            If (CType(charger.Protocol, TorvaNo.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) And charger.Software.Major = 3) _
                 OrElse OperatorType <> StartupMode.User Then
                 If OperatorType <> StartupMode.User Then
                     gridChargeView.Visible = True
@@ -428,7 +428,7 @@ Partial Public Class MainDialog
                 lblChargeEventDisable2.Visible = True
                 ' The second line of the message names whichever condition failed: the version
                 ' when low memory is valid, the serial number otherwise.
-                If CType(charger.Protocol, DeltaQ.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) Then
+                If CType(charger.Protocol, TorvaNo.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) Then
                     lblChargeEventDisable2.Text = "have software version 3 or higher."
                 Else
                     lblChargeEventDisable2.Text = "have serial number that begins with 'DQCM'."

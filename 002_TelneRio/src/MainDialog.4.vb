@@ -1,6 +1,6 @@
-Imports DeltaQ.Communications
+Imports TorvaNo.Communications
 Imports System.Threading
-Imports DeltaQ
+Imports TorvaNo
 
 Partial Public Class MainDialog
     Inherits System.Windows.Forms.Form

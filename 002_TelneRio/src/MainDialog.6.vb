@@ -1,6 +1,6 @@
 Imports TorvaNo
 Imports TorvaNo.Communications
-Imports TorvaNo.Communications.GalveniaCharger
+Imports TorvaNo.Communications.QuiqCharger
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports TorvaNo.Common
@@ -15,7 +15,7 @@ Partial Public Class MainDialog
         Dim reg As Microsoft.Win32.RegistryKey
 
         reg = Microsoft.Win32.Registry.LocalMachine
-        Dim keyvalue = "SOFTWARE\\TorvaNo Technologies Corp.\\GalveNiaChargeTracking"
+        Dim keyvalue = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
         Dim regKey As Microsoft.Win32.RegistryKey
         Dim REGvalue As String
 
@@ -61,13 +61,13 @@ Partial Public Class MainDialog
         '---- Display Charge Summary of last charge event.
         Dim serialNumber As String
         Dim strcheck As String
-        Dim ChargeEventStruct As GalveNiaClubDataBase.ChargeEventStruct
+        Dim ChargeEventStruct As QuiQClubDataBase.ChargeEventStruct
 
         ' lastStatus must be set before this runs, because its serial number picks the record.
         serialNumber = lastStatus.SerialNumber
 
 
-        strcheck = m_db.GetLatestRecord(serialNumber, GalveNiaClubDataBase.GalveNiaClubRecordType.Charge)
+        strcheck = m_db.GetLatestRecord(serialNumber, QuiQClubDataBase.QuiQClubRecordType.Charge)
         ' An empty result means the charger has no charge record. Otherwise it holds the record
         ' number, which CInt needs to be numeric.
         If strcheck <> "" Then
@@ -393,7 +393,7 @@ Partial Public Class MainDialog
 
         reg = Microsoft.Win32.Registry.LocalMachine
 
-        Dim keyvalue = "SOFTWARE\\TorvaNo Technologies Corp.\\GalveNiaChargeTracking"
+        Dim keyvalue = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
 
         AutoUpload = "OnlineDBDisclaimer"
 
@@ -463,6 +463,6 @@ Partial Public Class MainDialog
         HourGlass = 4
     End Enum
 
-    Public Delegate Sub NewChargerStatusValuesEventHandler(ByVal actionPerc100 As TorvaNo.Communications.GalveniaCharger.LightActionSelection, ByVal actionPerc80 As TorvaNo.Communications.GalveniaCharger.LightActionSelection, ByVal actionAC As TorvaNo.Communications.GalveniaCharger.LightActionSelection, ByVal actionFault As TorvaNo.Communications.GalveniaCharger.LightActionSelection)
+    Public Delegate Sub NewChargerStatusValuesEventHandler(ByVal actionPerc100 As TorvaNo.Communications.QuiqCharger.LightActionSelection, ByVal actionPerc80 As TorvaNo.Communications.QuiqCharger.LightActionSelection, ByVal actionAC As TorvaNo.Communications.QuiqCharger.LightActionSelection, ByVal actionFault As TorvaNo.Communications.QuiqCharger.LightActionSelection)
 
 End Class

@@ -1,5 +1,5 @@
-Imports DeltaQ
-Imports DeltaQ.Communications
+Imports TorvaNo
+Imports TorvaNo.Communications
 Imports Microsoft.Win32
 
 Partial Public Class MainDialog
@@ -911,7 +911,7 @@ Partial Public Class MainDialog
 
         Dim strRegValue As String
         Dim ourKey As RegistryKey = Registry.LocalMachine
-        Dim strDRWKey As String = "SOFTWARE\\Delta-Q Technologies Corp.\\QuiQChargeTracking"
+        Dim strDRWKey As String = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
         Dim keyToQueryEdit As RegistryKey
         Dim strRegName As String
 
@@ -940,7 +940,7 @@ Partial Public Class MainDialog
 
         Dim strRegValue As String
         Dim ourKey As RegistryKey = Registry.LocalMachine
-        Dim strDRWKey As String = "SOFTWARE\\Delta-Q Technologies Corp.\\QuiQChargeTracking"
+        Dim strDRWKey As String = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
         Dim keyToQueryEdit As RegistryKey
         Dim strRegName As String
         Dim strDefaultVal As String
@@ -986,7 +986,7 @@ Partial Public Class MainDialog
 
         Dim strRegValue As String
         Dim ourKey As RegistryKey = Registry.LocalMachine
-        Dim strDRWKey As String = "SOFTWARE\\Delta-Q Technologies Corp.\\QuiQChargeTracking"
+        Dim strDRWKey As String = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
         Dim keyToQueryEdit As RegistryKey
         Dim strRegName As String
 

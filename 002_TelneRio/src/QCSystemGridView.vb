@@ -177,12 +177,12 @@ Public Class QCSystemGridView : Inherits SortedDataGridView
             numlabel.Text = "of      " & CStr(n) & "   System Events"
         End If
         'Set the arrows on the headers
-        Dim sortOrders As List(Of SortOrderDescStruct) = SortOrderDescription
+        Dim sortOrders As List(Of DataGridComparer.SortOrderDescStruct) = SortOrderDescription
         ' Every arrow is cleared first so columns dropped from the sort lose theirs.
         For Each c As DataGridViewColumn In Columns
             c.HeaderCell.SortGlyphDirection = SortOrder.None
         Next
-        For Each sorter As SortOrderDescStruct In sortOrders
+        For Each sorter As DataGridComparer.SortOrderDescStruct In sortOrders
             If sorter.bAscending Then
                 Columns(sorter.nIndex).HeaderCell.SortGlyphDirection = SortOrder.Ascending
             Else

@@ -21,11 +21,11 @@ Imports TorvaNo.Communications
     ''' <summary>
     ''' Shared, so Init on any grid replaces the database and charger seen by every grid.
     ''' </summary>
-    Protected Shared m_db As GalveNiaClubDataBase = Nothing
+    Protected Shared m_db As QuiQClubDataBase = Nothing
     Protected Shared m_charger As AbstractCharger = Nothing
 
-    Protected Shared m_listSystemEvents As List(Of GalveNiaClubDataBase.SystemEventStruct)
-    Protected Shared m_listChargeEvents As List(Of GalveNiaClubDataBase.ChargeEventStruct)
+    Protected Shared m_listSystemEvents As List(Of QuiQClubDataBase.SystemEventStruct)
+    Protected Shared m_listChargeEvents As List(Of QuiQClubDataBase.ChargeEventStruct)
 
     Public Delegate Sub RefreshCallBack()
 
@@ -80,7 +80,7 @@ Imports TorvaNo.Communications
     ''' Order matters: rows are cleared before the reload, and highlighting runs on the freshly
     ''' loaded rows.
     ''' </summary>
-    Public Overridable Sub Init(ByRef db As GalveNiaClubDataBase, ByRef charger As AbstractCharger)
+    Public Overridable Sub Init(ByRef db As QuiQClubDataBase, ByRef charger As AbstractCharger)
         m_db = db
         m_charger = charger
         Me.AllowUserToAddRows = False

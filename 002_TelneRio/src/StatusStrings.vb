@@ -46,89 +46,89 @@ Public Class StatusStrings
         Return retStr
     End Function
 
-    Public Function GetProgEventString(ByVal nProgEvent As GalveniaCharger.ProgEvents) As String
+    Public Function GetProgEventString(ByVal nProgEvent As QuiqCharger.ProgEvents) As String
         Return GetProgramEventString(nProgEvent)
     End Function
 
-    Public Function GetChargeFaultString(ByVal chgFaultPattern As GalveniaCharger.ChargeFaults) As String
+    Public Function GetChargeFaultString(ByVal chgFaultPattern As QuiqCharger.ChargeFaults) As String
         Return (GetInfoString(GetChargeFaultStrList(chgFaultPattern)))
     End Function
 
-    Public Function GetChargeStatusString(ByVal nChargeStatus As GalveniaCharger.ChargeStatus) As String
+    Public Function GetChargeStatusString(ByVal nChargeStatus As QuiqCharger.ChargeStatus) As String
         Return (GetInfoString(GetChargeStatusStrList(nChargeStatus)))
     End Function
 
-    Public Function GetChargeExceptionString(ByVal nChgException As GalveniaCharger.ChargeExceptions) As String
+    Public Function GetChargeExceptionString(ByVal nChgException As QuiqCharger.ChargeExceptions) As String
         Return (GetInfoString(GetChargeExceptionStrList(nChgException)))
     End Function
 
-    Public Function GetChargeFaultStrList(ByVal chgFaultPattern As GalveniaCharger.ChargeFaults) As List(Of String)
+    Public Function GetChargeFaultStrList(ByVal chgFaultPattern As QuiqCharger.ChargeFaults) As List(Of String)
         ' A new LangString is built on every call.
         Dim langStr As LangString = New LangString()
         Dim retArray As List(Of String) = New List(Of String)
 
         ' Each flag is tested on its own, so several faults give several entries, in this fixed
         ' order.
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.GALVENIA_FAULT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_QUIQFAULT"))
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.BATT_HI_VOLT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_HIGHBATTV"))
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.BATT_LO_VOLT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_LOWBATTV"))
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.BATT_TEMP_OOR) > 0 Then retArray.Add(langStr.GetString("CHGFLT_BATTTEMP"))
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.OVERTEMP) > 0 Then retArray.Add(langStr.GetString("CHGFLT_OVERTEMP"))
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.BAD_BATT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_BADBATT"))
-        If (chgFaultPattern And GalveniaCharger.ChargeFaults.TIME_OUT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_TIMEOUT"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.GALVENIA_FAULT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_QUIQFAULT"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.BATT_HI_VOLT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_HIGHBATTV"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.BATT_LO_VOLT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_LOWBATTV"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.BATT_TEMP_OOR) > 0 Then retArray.Add(langStr.GetString("CHGFLT_BATTTEMP"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.OVERTEMP) > 0 Then retArray.Add(langStr.GetString("CHGFLT_OVERTEMP"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.BAD_BATT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_BADBATT"))
+        If (chgFaultPattern And QuiqCharger.ChargeFaults.TIME_OUT) > 0 Then retArray.Add(langStr.GetString("CHGFLT_TIMEOUT"))
 
         Return retArray
     End Function
 
-    Public Function GetProgramEventString(ByVal nProgEvent As GalveniaCharger.ProgEvents) As String
+    Public Function GetProgramEventString(ByVal nProgEvent As QuiqCharger.ProgEvents) As String
         Dim langStr As LangString = New LangString()
         ' If no comparison matches, the untranslated "UNKNOWN" is returned.
         Dim strRet As String = "UNKNOWN"
-        If (nProgEvent = GalveniaCharger.ProgEvents.STARTCHARGE) Then strRet = langStr.GetString("PROGEVT_START")
-        If (nProgEvent = GalveniaCharger.ProgEvents.ENTERPROGCHARGE) Then strRet = langStr.GetString("PROGEVT_ENTER")
-        If (nProgEvent = GalveniaCharger.ProgEvents.MONA) Then strRet = langStr.GetString("PROGEVT_MON_A")
-        If (nProgEvent = GalveniaCharger.ProgEvents.MONB) Then strRet = langStr.GetString("PROGEVT_MON_B")
-        If (nProgEvent = GalveniaCharger.ProgEvents.MONC) Then strRet = langStr.GetString("PROGEVT_MON_C")
-        If (nProgEvent = GalveniaCharger.ProgEvents.TIMERA) Then strRet = langStr.GetString("PROGEVT_TIMER_A")
-        If (nProgEvent = GalveniaCharger.ProgEvents.TIMERB) Then strRet = langStr.GetString("PROGEVT_TIMER_B")
-        If (nProgEvent = GalveniaCharger.ProgEvents.TIMERC) Then strRet = langStr.GetString("PROGEVT_TIMER_C")
-        If (nProgEvent = GalveniaCharger.ProgEvents.EXTALGDISABLE) Then strRet = langStr.GetString("PROGEVT_ALGDISABLE")
-        If (nProgEvent = GalveniaCharger.ProgEvents.ACFAIL) Then strRet = langStr.GetString("PROGEVT_ACFAIL")
-        If (nProgEvent = GalveniaCharger.ProgEvents.DCBATTOFFRANGE) Then strRet = langStr.GetString("PROGEVT_DCOOR")
-        If (nProgEvent = GalveniaCharger.ProgEvents.INTERNALWATCHDOGTO) Then strRet = langStr.GetString("PROGEVT_WDTIMEOUT")
-        If (nProgEvent = GalveniaCharger.ProgEvents.UNKNOWNEVT) Then strRet = langStr.GetString("PROGEVT_UNHANDLED")
+        If (nProgEvent = QuiqCharger.ProgEvents.STARTCHARGE) Then strRet = langStr.GetString("PROGEVT_START")
+        If (nProgEvent = QuiqCharger.ProgEvents.ENTERPROGCHARGE) Then strRet = langStr.GetString("PROGEVT_ENTER")
+        If (nProgEvent = QuiqCharger.ProgEvents.MONA) Then strRet = langStr.GetString("PROGEVT_MON_A")
+        If (nProgEvent = QuiqCharger.ProgEvents.MONB) Then strRet = langStr.GetString("PROGEVT_MON_B")
+        If (nProgEvent = QuiqCharger.ProgEvents.MONC) Then strRet = langStr.GetString("PROGEVT_MON_C")
+        If (nProgEvent = QuiqCharger.ProgEvents.TIMERA) Then strRet = langStr.GetString("PROGEVT_TIMER_A")
+        If (nProgEvent = QuiqCharger.ProgEvents.TIMERB) Then strRet = langStr.GetString("PROGEVT_TIMER_B")
+        If (nProgEvent = QuiqCharger.ProgEvents.TIMERC) Then strRet = langStr.GetString("PROGEVT_TIMER_C")
+        If (nProgEvent = QuiqCharger.ProgEvents.EXTALGDISABLE) Then strRet = langStr.GetString("PROGEVT_ALGDISABLE")
+        If (nProgEvent = QuiqCharger.ProgEvents.ACFAIL) Then strRet = langStr.GetString("PROGEVT_ACFAIL")
+        If (nProgEvent = QuiqCharger.ProgEvents.DCBATTOFFRANGE) Then strRet = langStr.GetString("PROGEVT_DCOOR")
+        If (nProgEvent = QuiqCharger.ProgEvents.INTERNALWATCHDOGTO) Then strRet = langStr.GetString("PROGEVT_WDTIMEOUT")
+        If (nProgEvent = QuiqCharger.ProgEvents.UNKNOWNEVT) Then strRet = langStr.GetString("PROGEVT_UNHANDLED")
         Return strRet
     End Function
 
-    Public Function GetChargeStatusStrList(ByVal nChargeStatus As GalveniaCharger.ChargeStatus) As List(Of String)
+    Public Function GetChargeStatusStrList(ByVal nChargeStatus As QuiqCharger.ChargeStatus) As List(Of String)
         Dim langStr As LangString = New LangString()
         Dim retArray As List(Of String) = New List(Of String)
 
         ' Status is a bit pattern; every set flag adds its own entry.
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.LESSTHAN80) > 0 Then retArray.Add(langStr.GetString("CHGST_LESSTHAN80"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.ABOVE80) > 0 Then retArray.Add(langStr.GetString("CHGST_GREATERTHAN80"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.RESTING) > 0 Then retArray.Add(langStr.GetString("CHGST_RESTING"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.FINISHING) > 0 Then retArray.Add(langStr.GetString("CHGST_FINISHING"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.EQUALIZATION) > 0 Then retArray.Add(langStr.GetString("CHGST_EQULISATION"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.COMPLETE) > 0 Then retArray.Add(langStr.GetString("CHGST_COMPLETE"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.INACTIVE) > 0 Then retArray.Add(langStr.GetString("CHGST_INACTIVE"))
-        If (nChargeStatus And GalveniaCharger.ChargeStatus.POWERSUPPLY) > 0 Then retArray.Add(langStr.GetString("CHGST_PWRSUPPLY"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.LESSTHAN80) > 0 Then retArray.Add(langStr.GetString("CHGST_LESSTHAN80"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.ABOVE80) > 0 Then retArray.Add(langStr.GetString("CHGST_GREATERTHAN80"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.RESTING) > 0 Then retArray.Add(langStr.GetString("CHGST_RESTING"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.FINISHING) > 0 Then retArray.Add(langStr.GetString("CHGST_FINISHING"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.EQUALIZATION) > 0 Then retArray.Add(langStr.GetString("CHGST_EQULISATION"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.COMPLETE) > 0 Then retArray.Add(langStr.GetString("CHGST_COMPLETE"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.INACTIVE) > 0 Then retArray.Add(langStr.GetString("CHGST_INACTIVE"))
+        If (nChargeStatus And QuiqCharger.ChargeStatus.POWERSUPPLY) > 0 Then retArray.Add(langStr.GetString("CHGST_PWRSUPPLY"))
 
         Return retArray
     End Function
 
-    Public Function GetChargeExceptionStrList(ByVal nChgException As GalveniaCharger.ChargeExceptions) As List(Of String)
+    Public Function GetChargeExceptionStrList(ByVal nChgException As QuiqCharger.ChargeExceptions) As List(Of String)
         Dim langStr As LangString = New LangString()
         Dim retArray As List(Of String) = New List(Of String)
 
         ' Exceptions are a bit pattern; every set flag adds its own entry.
-        If (nChgException And GalveniaCharger.ChargeExceptions.ENTERCHARGE_ACBROWNOUTSTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_ACBROWNOUT"))
-        If (nChgException And GalveniaCharger.ChargeExceptions.ENTERCHARGE_ACOUTOFRANGESTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_ACOUTRANGE"))
-        If (nChgException And GalveniaCharger.ChargeExceptions.ENTERCHARGE_TEMPUNDERRANGESTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_UNDERTEMP"))
-        If (nChgException And GalveniaCharger.ChargeExceptions.TEMPCUTOUTSTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_THERMCUT"))
-        If (nChgException And GalveniaCharger.ChargeExceptions.THERMALSHUTDOWNSTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_THERMSHUT"))
-        If (nChgException And GalveniaCharger.ChargeExceptions.UNHANDLEDCHGEXCEPTION) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_UNHANDLED"))
-        If (nChgException And GalveniaCharger.ChargeExceptions.MAINTCYCLESTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_MAINTCYCLE"))
+        If (nChgException And QuiqCharger.ChargeExceptions.ENTERCHARGE_ACBROWNOUTSTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_ACBROWNOUT"))
+        If (nChgException And QuiqCharger.ChargeExceptions.ENTERCHARGE_ACOUTOFRANGESTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_ACOUTRANGE"))
+        If (nChgException And QuiqCharger.ChargeExceptions.ENTERCHARGE_TEMPUNDERRANGESTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_UNDERTEMP"))
+        If (nChgException And QuiqCharger.ChargeExceptions.TEMPCUTOUTSTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_THERMCUT"))
+        If (nChgException And QuiqCharger.ChargeExceptions.THERMALSHUTDOWNSTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_THERMSHUT"))
+        If (nChgException And QuiqCharger.ChargeExceptions.UNHANDLEDCHGEXCEPTION) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_UNHANDLED"))
+        If (nChgException And QuiqCharger.ChargeExceptions.MAINTCYCLESTS) > 0 Then retArray.Add(langStr.GetString("CHGEXCP_MAINTCYCLE"))
 
         Return retArray
     End Function

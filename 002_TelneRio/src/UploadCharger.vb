@@ -90,7 +90,7 @@ Partial Public Class UploadCharger
 
 #Region "Private Variables"
     Private m_db As QuiQClubDataBase = Nothing
-    Private m_charger As DeltaQ.Communications.QuiqCharger = Nothing
+    Private m_charger As TorvaNo.Communications.QuiqCharger = Nothing
     Private m_startPath As String = ""          '' starting path for file searching
     Private m_lastPath As String = ""           '' last path used to figure out default location of mdb file
     Private m_strSN As String = ""              '' serial number of connected serial number
@@ -107,7 +107,7 @@ Partial Public Class UploadCharger
     ''' Initiailize variables before showing form.
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub New(ByRef db As QuiQClubDataBase, ByRef charger As DeltaQ.Communications.QuiqCharger, ByVal strSN As String)
+    Public Sub New(ByRef db As QuiQClubDataBase, ByRef charger As TorvaNo.Communications.QuiqCharger, ByVal strSN As String)
 
         ' This call is required by the designer.
         InitializeComponent()
@@ -491,8 +491,8 @@ Partial Public Class UploadCharger
     ''' <remarks>
     ''' Conversion done based upon QuiQCharger documentation.
     ''' </remarks>
-    Private Function ConvertToRawChgEvent(ByVal chgEvent As QuiQClubDataBase.ChargeEventStruct) As DeltaQ.Communications.QuiqCharger.RawChargeEvent
-        Dim chgRawEvent As New DeltaQ.Communications.QuiqCharger.RawChargeEvent        ' type charger returns
+    Private Function ConvertToRawChgEvent(ByVal chgEvent As QuiQClubDataBase.ChargeEventStruct) As TorvaNo.Communications.QuiqCharger.RawChargeEvent
+        Dim chgRawEvent As New TorvaNo.Communications.QuiqCharger.RawChargeEvent        ' type charger returns
 
         Try
 
@@ -582,8 +582,8 @@ Partial Public Class UploadCharger
     ''' <remarks>
     ''' Conversion performed based upon the QuiQCharger spec.
     ''' </remarks>
-    Private Function ConvertToRawSysEvent(ByVal sysEvent As QuiQClubDataBase.SystemEventStruct) As DeltaQ.Communications.QuiqCharger.RawSystemEvent
-        Dim rawEvent As New DeltaQ.Communications.QuiqCharger.RawSystemEvent
+    Private Function ConvertToRawSysEvent(ByVal sysEvent As QuiQClubDataBase.SystemEventStruct) As TorvaNo.Communications.QuiqCharger.RawSystemEvent
+        Dim rawEvent As New TorvaNo.Communications.QuiqCharger.RawSystemEvent
 
         ' first lets copy over the stuff that seems common to all
         ' the system events
@@ -621,7 +621,7 @@ Partial Public Class UploadCharger
                     rawEvent.data(5) = CByte(sysEvent.nChgEventNum \ &H100S)
 
                     '' the BatteryCode must be exactly 6 characters
-                    bBytes = DeltaQ.Utilities.CStrToBytes(sysEvent.strBattCode)
+                    bBytes = TorvaNo.Utilities.CStrToBytes(sysEvent.strBattCode)
                     ' Exactly six bytes are copied into data(6) through data(11). If CStrToBytes
                     ' returns fewer than six bytes, Array.Copy throws. The catch below only logs
                     ' it, and the event is returned with those bytes left at zero.
@@ -694,7 +694,7 @@ Partial Public Class UploadCharger
                 oe = oeOutput.ls.Item(i)            ' get item
                 ' Any type other than System is treated as a charge event.
                 If (oe.typEvent = QuiQClubDataBase.QuiQClubRecordType.System) Then
-                    Dim rawSysEvent As DeltaQ.Communications.QuiqCharger.RawSystemEvent = ConvertToRawSysEvent(oe.system)
+                    Dim rawSysEvent As TorvaNo.Communications.QuiqCharger.RawSystemEvent = ConvertToRawSysEvent(oe.system)
 
                     ' try to write system event to charger
                     If (m_charger.SetSystemEvent(rawSysEvent) <> 0) Then
@@ -705,7 +705,7 @@ Partial Public Class UploadCharger
                 Else
                     ' A non-zero return from either Set call marks failure, but writing continues
                     ' with the remaining events.
-                    Dim rawChgEvent As DeltaQ.Communications.QuiqCharger.RawChargeEvent = ConvertToRawChgEvent(oe.charge)
+                    Dim rawChgEvent As TorvaNo.Communications.QuiqCharger.RawChargeEvent = ConvertToRawChgEvent(oe.charge)
 
                     ' try to write charge event to charger
                     If (m_charger.SetChargeEvent(rawChgEvent) <> 0) Then

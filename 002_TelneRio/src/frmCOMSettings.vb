@@ -2,7 +2,7 @@ Imports System
 Imports System.Collections.Generic
 Imports System.IO.Ports
 
-Imports DeltaQ.Communications
+Imports TorvaNo.Communications
 Imports System.Windows.Forms
 
 <CLSCompliant(False)> _
