@@ -317,6 +317,21 @@ Partial Public Class MainDialog
 
     End Sub
 
+    ''' <summary>
+    ''' Ends an online-database job on the UI thread: turns back on what the upload and Get From
+    ''' TorvaNo DB stopped, and shows the grids with the records the job brought.
+    ''' </summary>
+    Private Sub DeltaQDBJobCompleted()
+        statusApp.StartWork()
+        cbSeparate.Enabled = True
+        gridChargeView.Enabled = True
+        gridChargeView.Visible = True
+        gridAllView.Enabled = True
+        RefreshGridViews()
+        SetSystemChargerViews(cbSeparate.Checked)
+        timerDBStatus.Enabled = True
+    End Sub
+
     Private Sub deltaQDBApp_ProgressReported(ByVal percentComplete As Integer, ByVal status As String) Handles deltaQDBApp.ProgressReported
         Try
             delegatedUpdateVal = percentComplete

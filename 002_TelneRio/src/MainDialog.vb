@@ -146,4 +146,22 @@ Partial Public Class MainDialog
         End Set
     End Property
 
+    ''' <summary>
+    ''' Builds the main window for the charger found at start-up. startDir, from -STARTDIR, is the
+    ''' folder the algorithm files are listed from. The window's own set-up runs on Load.
+    ''' </summary>
+    Public Sub New(ByVal chgr As AbstractCharger, ByVal startDir As String)
+        InitializeComponent()
+        charger = chgr
+        InitDatabase(PassEncryption.OperatorType)
+        txtFolder.Text = startDir
+        algPath = startDir
+
+        updateDelegate = AddressOf UpdateProgressBar
+        uploadChargeEventDelegate = AddressOf UploadToDeltaQDBToolStripMenuItem_Click
+        programmingCompletedDelegate = AddressOf DeltaQDBJobCompleted
+        AddHandler Load, AddressOf frmProgram_Load
+        AddHandler Closing, AddressOf frmProgram_Closing
+    End Sub
+
 End Class
