@@ -402,12 +402,10 @@ Public Class DataBase
     ''' <returns>True on success. False on failure</returns>
     ''' <remarks></remarks>
     Private Function CreateAccessDatabase(ByRef DatabaseFullPath As String) As Boolean
-        ' The COM object created from this class id is used as an ADOX.Catalog.
-        Const CREATE_CLSID As String = "00000602-0000-0010-8000-00AA006D2EA4"
-        Dim clsid As New System.Guid(CREATE_CLSID)
+        ' The catalog is found by its ProgId.
         Dim cat As ADOX.Catalog
         Dim bRetVal As Boolean = False
-        cat = Activator.CreateInstance(Type.GetTypeFromCLSID(clsid))
+        cat = CreateObject("ADOX.Catalog")
         Try
             ' The password here must match the one in GetConnection, or the new file cannot be
             ' opened.

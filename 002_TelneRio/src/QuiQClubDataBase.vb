@@ -886,6 +886,22 @@ Public Class QuiQClubDataBase
     End Function
 
     ''' <summary>
+    ''' Reads an upload time back into dt: the GetTimeString form "yyyy-MM-dd HH.mm.ss" of the
+    ''' structures filled by ConvertTo...Struct, or the text ReadAllRecords makes of a DownloadTime
+    ''' value, which is the date in the current culture (the date alone at midnight). Returns False
+    ''' and leaves dt as it was when strTime is neither.
+    ''' </summary>
+    Public Shared Function ExtractTime(ByRef dt As DateTime, ByVal strTime As String) As Boolean
+        Dim parsed As DateTime
+        If DateTime.TryParseExact(strTime, "yyyy-MM-dd HH.mm.ss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, parsed) _
+            OrElse DateTime.TryParse(strTime, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, parsed) Then
+            dt = parsed
+            Return True
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
     ''' Returns True when this charge event came from the last AddEvents upload. The key is the
     ''' serial number followed by the event number.
     ''' </summary>
