@@ -449,7 +449,7 @@ Namespace TorvaNo.Communications
                                   rec.nTimeStamp = ev.data(2) * 256 + ev.data(3)
                                   rec.nLastChgEventNumber = ev.data(4) + ev.data(5) * 256
                                   If ev.nEventType = SystemEventType.NEW_BATT_DETECTED Then
-                                      rec.strBatteryCode = Encoding.ASCII.GetString(ev.data, 6, 6)
+                                      rec.strBatteryCode = Encoding.ASCII.GetString(ev.data, 6, 6).TrimEnd(ControlChars.NullChar)
                                   Else
                                       rec.nAlgID = ev.data(6) + ev.data(7) * 256
                                       rec.nAlgVerMajor = ev.data(8)

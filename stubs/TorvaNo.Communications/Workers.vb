@@ -186,11 +186,11 @@ Namespace TorvaNo.Communications
                          If status.ChargerState = ChargerStatus.ChargerConnect.NoCharger Then Return ProgrammingResult.NoChargerConnected
                          Dim nTotal As Integer = 0
                          For Each file As EncFile In list
-                             nTotal += If(file.Software.Count + file.SoftwareLow.Count > 0, file.Software.Count + file.SoftwareLow.Count, file.Algorithm.Count)
+                             Dim nImages As Integer = file.Software.Count + file.SoftwareLow.Count
+                             If nImages + file.Algorithm.Count = 0 Then Return ProgrammingResult.Failed
+                             nTotal += If(nImages > 0, nImages, file.Algorithm.Count)
                          Next
-                         If nTotal = 0 OrElse list.Exists(Function(f) f.Software.Count + f.SoftwareLow.Count + f.Algorithm.Count = 0) Then
-                             Return ProgrammingResult.Failed
-                         End If
+                         If nTotal = 0 Then Return ProgrammingResult.Failed
                          status.ChargerState = ChargerStatus.ChargerConnect.ChargerLoading
                          report(0, status)
                          Dim nDone As Integer = 0
