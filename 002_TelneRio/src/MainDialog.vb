@@ -153,6 +153,7 @@ Partial Public Class MainDialog
     Public Sub New(ByVal chgr As AbstractCharger, ByVal startDir As String)
         InitializeComponent()
         charger = chgr
+        lastStatus = New ChargerStatus
         InitDatabase(PassEncryption.OperatorType)
         txtFolder.Text = startDir
         algPath = startDir

@@ -102,8 +102,8 @@ Module QuiQProgrammer
                 Dim ValueName As String = "OnlineDBDisclaimer"
                 Dim cu As RegistryKey = Registry.LocalMachine
 
-                ' Open a subKey as read-only.
-                Key = cu.OpenSubKey(SubKey, False)
+                ' Open the subKey, creating it on a first start.
+                Key = cu.CreateSubKey(SubKey)
                 Dim DontShowDisclaimerAgain As Boolean = False
                 ' A missing registry value counts as False.
                 If Not IsNothing(Key.GetValue(ValueName)) Then
