@@ -77,25 +77,41 @@ Public Module TestEnvironment
         Return chgr
     End Function
 
+    Private s_uiControl As Control
+
     ''' <summary>
-    ''' Runs the action on a UI thread of its own (STA, with a Windows Forms synchronisation
-    ''' context) and rethrows what it threw. Fails when it takes longer than the timeout.
+    ''' Runs the action on the tests' UI thread and rethrows what it threw. Fails when it takes
+    ''' longer than the timeout. All tests share one UI thread (STA, running a message loop), as the
+    ''' program has one: under Mono, messages posted to a second UI thread can be lost.
     ''' </summary>
     Public Sub RunOnUiThread(ByVal action As Action, Optional ByVal timeoutSeconds As Integer = 60)
+        If s_uiControl Is Nothing Then
+            Dim ready As New ManualResetEvent(False)
+            Dim thread As New Thread(
+                Sub()
+                    s_uiControl = New Control()
+                    s_uiControl.Handle.ToString()
+                    ready.Set()
+                    Application.Run()
+                End Sub)
+            thread.SetApartmentState(ApartmentState.STA)
+            thread.IsBackground = True
+            thread.Start()
+            ready.WaitOne()
+        End If
         Dim failure As Exception = Nothing
-        Dim thread As New Thread(
+        Dim done As New ManualResetEvent(False)
+        s_uiControl.BeginInvoke(New MethodInvoker(
             Sub()
                 Try
-                    SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                     action()
                 Catch ex As Exception
                     failure = ex
+                Finally
+                    done.Set()
                 End Try
-            End Sub)
-        thread.SetApartmentState(ApartmentState.STA)
-        thread.IsBackground = True
-        thread.Start()
-        If Not thread.Join(TimeSpan.FromSeconds(timeoutSeconds)) Then
+            End Sub))
+        If Not done.WaitOne(TimeSpan.FromSeconds(timeoutSeconds)) Then
             Throw New TimeoutException("The UI thread did not finish in " & timeoutSeconds & " s.")
         End If
         If failure IsNot Nothing Then
