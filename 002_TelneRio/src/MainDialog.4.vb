@@ -45,9 +45,9 @@ Partial Public Class MainDialog
                     lblProgramming.Text = "WAIT..."
                 Else
                     lblProgramming.Text = "Done."
-                    ' The upload is gated on the exact label text, so any change to the connection
-                    ' message wording silently turns auto-upload off.
-                    If AutoUploadDBToolStripMenuItem.Checked AndAlso lbDownInfo.Text = "Northwind Charge Event Server Connection OK." Then
+                    ' The upload is gated on the label text UpdateProgressBar shows for a good
+                    ' connection.
+                    If AutoUploadDBToolStripMenuItem.Checked AndAlso lbDownInfo.Text = "TorvaNo Charge Event Server Connection OK." Then
                         ' Invoke runs the upload on the UI thread and blocks until it returns;
                         ' both delegate arguments are passed as Nothing.
                         Me.Invoke(uploadChargeEventDelegate, New Object() {Nothing, Nothing})
