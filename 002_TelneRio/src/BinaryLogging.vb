@@ -445,7 +445,7 @@ Public Class BinaryLogging
         End Try
     End Sub
     ''' <summary>
-    ''' VerNum, SerialNumber,EventNum, PerCell Float
+    ''' VerNum, SerialNumber, Time, TimeZone, EventNum, PerCell Float
     ''' </summary>
     ''' <param name="reader"></param>
     ''' <returns></returns>
@@ -457,6 +457,12 @@ Public Class BinaryLogging
 
             binHdr.nVersionNum = reader.ReadInt32()
             binHdr.serialNumber = reader.ReadString()
+            ' WriteFileHeader's time stamp (six Int32), daylight-saving flag and time zone name are
+            ' skipped.
+            For n As Integer = 1 To 7
+                reader.ReadInt32()
+            Next
+            reader.ReadString()
             binHdr.nEventNum = reader.ReadInt32()
             binHdr.dPerCellFactor = reader.ReadDouble()
             binHdr.nHdrSignature = reader.ReadInt32()

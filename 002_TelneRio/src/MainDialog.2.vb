@@ -65,6 +65,14 @@ Partial Public Class MainDialog
         lastStatus = status
         '   Fixup/change the Menu enabled/disable based on the Current Charger
         UpdateMenuStrip(lastStatus)
+        ' The charger's lamps (LEDIndicators): 100 % on when the charge is complete; 80 % flashing
+        ' below 80 % and on above it; AC on while a charger answers; fault on with any fault bit.
+        RaiseEvent NewChargerStatusValues( _
+            If((lastStatus.nChargeStatus And QuiqCharger.ChargeStatus.COMPLETE) <> 0, QuiqCharger.LightActionSelection.LightOn, QuiqCharger.LightActionSelection.LightOff), _
+            If((lastStatus.nChargeStatus And QuiqCharger.ChargeStatus.ABOVE80) <> 0, QuiqCharger.LightActionSelection.LightOn, _
+               If((lastStatus.nChargeStatus And QuiqCharger.ChargeStatus.LESSTHAN80) <> 0, QuiqCharger.LightActionSelection.LightFlash, QuiqCharger.LightActionSelection.LightOff)), _
+            If(lastStatus.ChargerState <> ChargerStatus.ChargerConnect.NoCharger, QuiqCharger.LightActionSelection.LightOn, QuiqCharger.LightActionSelection.LightOff), _
+            If(lastStatus.nChgFltPattern <> 0, QuiqCharger.LightActionSelection.LightOn, QuiqCharger.LightActionSelection.LightOff))
 
         Dim rgbSAState As AlgMemReportType
 
@@ -372,9 +380,9 @@ Partial Public Class MainDialog
                 chartVolts.Visible = True
             End If
         Else
-            ' The group and tab are hidden only while Connected. In other states they keep their
-            ' current visibility, and the warning appears only if the group is already hidden.
-            If lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerConnected Then
+            ' Away from the Connected state (UpdateActiveCharge handles that one) the group and tab
+            ' are hidden, so the warning shows in their place.
+            If lastStatus.ChargerState <> ChargerStatus.ChargerConnect.ChargerConnected Then
                 gbChgStatus.Visible = False
                 ActiveChargeChargeTabContain.Visible = False
             End If

@@ -208,8 +208,7 @@ Partial Public Class MainDialog
     End Sub
 
     Private Sub frmProgram_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
-        Dim bl As New BinaryLogging
-        bl.EndLogging()
+        If Not IsNothing(m_binLog) Then m_binLog.EndLogging()
         ' Also shuts down any threads that are open.
         statusApp.CancelAsync(New TimeSpan(0, 0, 2))
         programmerApp.CancelAsync(New TimeSpan(0, 0, 2))

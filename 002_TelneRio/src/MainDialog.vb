@@ -28,9 +28,9 @@ Partial Public Class MainDialog
 
     Private algPath As String
     ''' <summary>
-    ''' Starts False until explicitly set.
+    ''' Starts True, as the Filtered item of Options > Battery Voltage Display starts checked.
     ''' </summary>
-    Private m_bVoltFiltered As Boolean
+    Private m_bVoltFiltered As Boolean = True
 
     Private m_binLog As BinaryLogging
     Private m_iconList As ImageList

@@ -547,7 +547,7 @@ Partial Public Class MainDialog
     End Sub
 
 
-    Private Sub chartAmps_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chartAmps_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chartAmps.DoubleClick
 
         ' Originally charge tracker displayed full charge history graph in new window when user double clicked
         ' on curren graph.  Now it displays data history in a new window.
@@ -555,7 +555,7 @@ Partial Public Class MainDialog
 
     End Sub
 
-    Private Sub chartVolts_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chartVolts_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chartVolts.DoubleClick
 
         ' Originally charge tracker displayed full charge history graph in new window when user double clicked
         ' on voltage graph.  Now it displays data history in a new window.

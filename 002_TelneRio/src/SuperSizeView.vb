@@ -272,6 +272,10 @@ Public Class SuperSizeView
         m_dlgTempBattery.Show()
     End Sub
 
+    Private Sub IndicatorLampsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IndicatorLampsToolStripMenuItem.Click
+        DisplayLEDIndicators(True)
+    End Sub
+
     Private Sub ResetGraphs()
         largeChart.ResetGraph()
     End Sub
@@ -327,6 +331,7 @@ Public Class SuperSizeView
         shutDownMutex.WaitOne()
         RemoveHandler m_binLog.MoreDataAvailable, AddressOf MoreChartData
         shutDownMutex.ReleaseMutex()
+        DisplayLEDIndicators(False)
         Trace.WriteLine("Finished removing handlers for SuperSizeView.")
     End Sub
 #End Region
