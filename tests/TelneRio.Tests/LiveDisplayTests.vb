@@ -29,29 +29,6 @@ Public Class LiveDisplayTests
     End Sub
 
     ''' <summary>
-    ''' Posts to the UI thread it is made on. Mono's WindowsFormsSynchronizationContext posts to
-    ''' the first UI thread of the process only, so status reports would never reach the UI thread
-    ''' of a later test.
-    ''' </summary>
-    Private Class UiThreadContext
-        Inherits SynchronizationContext
-
-        Private ReadOnly m_control As New Control
-
-        Public Sub New()
-            m_control.CreateControl()
-        End Sub
-
-        Public Overrides Sub Post(ByVal d As SendOrPostCallback, ByVal state As Object)
-            m_control.BeginInvoke(d, state)
-        End Sub
-
-        Public Overrides Sub Send(ByVal d As SendOrPostCallback, ByVal state As Object)
-            m_control.Invoke(d, state)
-        End Sub
-    End Class
-
-    ''' <summary>
     ''' Shows MainDialog in Developer mode, as LoginFormPW leaves it after a valid login, on the
     ''' charger state given, runs the body on its UI thread and closes it; then puts the mode and
     ''' the charger back and deletes the binary logs the run wrote.
@@ -59,14 +36,11 @@ Public Class LiveDisplayTests
     Private Sub WithMainDialog(ByVal state As String, ByVal body As Action(Of MainDialog))
         Dim mode As PassEncryption.StartupMode = PassEncryption.OperatorType
         Dim charger As String = Environment.GetEnvironmentVariable("TELNERIO_CHARGER")
-        Dim autoInstall As Boolean = WindowsFormsSynchronizationContext.AutoInstall
         PassEncryption.OperatorType = PassEncryption.StartupMode.Developer
-        WindowsFormsSynchronizationContext.AutoInstall = False
         Try
             UseCharger(state)
             RunOnUiThread(
                 Sub()
-                    SynchronizationContext.SetSynchronizationContext(New UiThreadContext)
                     Using driver As New DialogDriver, dlg As New MainDialog(NewCharger(), "")
                         dlg.Show()
                         body(dlg)
@@ -76,7 +50,6 @@ Public Class LiveDisplayTests
                 End Sub)
         Finally
             PassEncryption.OperatorType = mode
-            WindowsFormsSynchronizationContext.AutoInstall = autoInstall
             Environment.SetEnvironmentVariable("TELNERIO_CHARGER", charger)
             DeleteLogs(SN)
         End Try

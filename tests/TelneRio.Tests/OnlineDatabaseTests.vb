@@ -197,7 +197,6 @@ Public Class OnlineDatabaseTests
                 Sub()
                     Using driver As New DialogDriver
                         Dim dlg As New MainDialog(NewCharger(), NewFolder("algs"))
-                        SynchronizationContext.SetSynchronizationContext(New WindowContext(dlg))
                         dlg.Show()
                         Try
                             test(dlg, driver)
@@ -211,29 +210,6 @@ Public Class OnlineDatabaseTests
             PassEncryption.OperatorType = savedMode
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Delivers posts on the main window's thread. Mono's WindowsFormsSynchronizationContext posts
-    ''' through one control made on the first UI thread of the run, so on a later test's UI thread
-    ''' what the charger workers post (status, job completion) would never arrive.
-    ''' </summary>
-    Private Class WindowContext
-        Inherits SynchronizationContext
-
-        Private ReadOnly m_window As Form
-
-        Public Sub New(ByVal window As Form)
-            m_window = window
-        End Sub
-
-        Public Overrides Sub Post(ByVal d As SendOrPostCallback, ByVal state As Object)
-            If m_window.IsHandleCreated Then m_window.BeginInvoke(d, state)
-        End Sub
-
-        Public Overrides Function CreateCopy() As SynchronizationContext
-            Return New WindowContext(m_window)
-        End Function
-    End Class
 
     ''' <summary>
     ''' File > TorvaNo DB > Upload to TorvaNo DB, until it reports its end.
