@@ -120,7 +120,7 @@ Public Class DataBase
                 ' The exact pattern is the form produced by ConvertCsvTimestamp and
                 ' GetTimeString. If neither parse succeeds, the raw string is bound.
                 If DateTime.TryParseExact(value, "yyyy-MM-dd HH.mm.ss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dt) _
-                    OrElse DateTime.TryParse(value, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dt) Then
+                    OrElse DateTime.TryParse(value, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, dt) Then
                     parameter.OleDbType = OleDbType.Date
                     parameter.Value = dt
                 End If

@@ -652,7 +652,7 @@ Partial Public Class MainDialog
     End Sub
 
 
-    Private Sub gridChargeView_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub gridChargeView_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gridChargeView.SelectionChanged
 
         ' Any selection is dropped at once, so these grids never show selected cells.
         If gridChargeView.SelectedCells.Count > 0 Then
@@ -661,7 +661,7 @@ Partial Public Class MainDialog
 
     End Sub
 
-    Private Sub gridSystemView_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub gridSystemView_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gridSystemView.SelectionChanged
 
         If gridSystemView.SelectedCells.Count > 0 Then
             gridSystemView.ClearSelection()

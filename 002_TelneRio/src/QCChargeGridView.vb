@@ -12,6 +12,7 @@ Imports TelneRio.QuiQClubDataBase
 ''' </summary>
 <CLSCompliant(False)>
 Public Class QCChargeGridView : Inherits SortedDataGridView
+    Protected m_sorter As GridChargeSort = Nothing
     ''' <summary>
     ''' fromField and toField must be assigned before Init, since Display reads their Text
     ''' without a null check; numlabel may stay Nothing.

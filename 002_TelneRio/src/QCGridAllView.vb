@@ -439,9 +439,9 @@ Public Class QCGridAllView
                             connectedCellStyle.BackColor = Color.DarkGray
                         End If
                         For col As Integer = CInt(EnAllEventHeaderName.HDCOL_CHRG_SN) To CInt(EnAllEventHeaderName.HDCOL_EVENT_TYPE)
-                            ' GetLastRow with no state filter returns the row just appended by
-                            ' Rows.Add. Each row gets its own style object.
-                            Me.Rows(Rows.GetLastRow(DataGridViewElementStates.None)).Cells(col).Style = connectedCellStyle
+                            ' The last row is the one just appended by Rows.Add. Each row gets its
+                            ' own style object.
+                            Me.Rows(Rows.Count - 1).Cells(col).Style = connectedCellStyle
                         Next
                     Else
                         aSysEvent.strChargerSN = CStr(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_CHRG_SN)))
@@ -455,7 +455,7 @@ Public Class QCGridAllView
                             connectedCellStyle.BackColor = Color.DarkGray
                         End If
                         For col As Integer = CInt(EnAllEventHeaderName.HDCOL_CHRG_SN) To CInt(EnAllEventHeaderName.HDCOL_EVENT_TYPE)
-                            Me.Rows(Rows.GetLastRow(DataGridViewElementStates.None)).Cells(col).Style = connectedCellStyle
+                            Me.Rows(Rows.Count - 1).Cells(col).Style = connectedCellStyle
                         Next
                     End If
                 Catch excpt As Exception
@@ -470,9 +470,7 @@ Public Class QCGridAllView
                         aChgEvent.strChargerSN = CStr(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_CHRG_SN)))
                         aChgEvent.nEventNum = CInt(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_EVENT_NUM)))
                         Dim connectedCellStyle As DataGridViewCellStyle = New DataGridViewCellStyle
-                        ' In this branch the white text goes to rows for which the connection
-                        ' check returns False.
-                        If (m_db.GetIsConnectedChargeEvent(aChgEvent) = False) Then
+                        If (m_db.GetIsConnectedChargeEvent(aChgEvent)) Then
                             connectedCellStyle.ForeColor = Color.White
                             connectedCellStyle.BackColor = Color.DarkGray
                         Else
@@ -480,13 +478,13 @@ Public Class QCGridAllView
                             connectedCellStyle.BackColor = Color.DarkGray
                         End If
                         For col As Integer = CInt(EnAllEventHeaderName.HDCOL_CHRG_SN) To CInt(EnAllEventHeaderName.HDCOL_EVENT_TYPE)
-                            Me.Rows(Rows.GetLastRow(DataGridViewElementStates.None)).Cells(col).Style = connectedCellStyle
+                            Me.Rows(Rows.Count - 1).Cells(col).Style = connectedCellStyle
                         Next
                     Else
                         aSysEvent.strChargerSN = CStr(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_CHRG_SN)))
                         aSysEvent.nEventNum = CInt(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_EVENT_NUM)))
                         Dim connectedCellStyle As DataGridViewCellStyle = New DataGridViewCellStyle
-                        If (m_db.GetIsConnectedSystemEvent(aSysEvent) = False) Then
+                        If (m_db.GetIsConnectedSystemEvent(aSysEvent)) Then
                             connectedCellStyle.ForeColor = Color.White
                             connectedCellStyle.BackColor = Color.DarkGray
                         Else
@@ -494,7 +492,7 @@ Public Class QCGridAllView
                             connectedCellStyle.BackColor = Color.DarkGray
                         End If
                         For col As Integer = CInt(EnAllEventHeaderName.HDCOL_CHRG_SN) To CInt(EnAllEventHeaderName.HDCOL_EVENT_TYPE)
-                            Me.Rows(Rows.GetLastRow(DataGridViewElementStates.None)).Cells(col).Style = connectedCellStyle
+                            Me.Rows(Rows.Count - 1).Cells(col).Style = connectedCellStyle
                         Next
                     End If
                 Catch excpt As Exception

@@ -163,7 +163,7 @@ Public Class QCSystemGridView : Inherits SortedDataGridView
                         celStyleSysEvent.BackColor = Color.DarkGray
                     End If
                     For nCol As Integer = 0 To NumSystemEventColumns - 1
-                        Rows(Rows.GetLastRow(DataGridViewElementStates.None)).Cells(nCol).Style = celStyleSysEvent
+                        Rows(Rows.Count - 1).Cells(nCol).Style = celStyleSysEvent
                     Next
                 End If
                 ' Counts every loaded event, not just those on the page.
