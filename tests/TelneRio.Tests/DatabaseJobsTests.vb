@@ -21,32 +21,6 @@ Friend Module DatabaseTestData
 
     Public ReadOnly UPLOAD_TIME As New DateTime(2022, 5, 6, 7, 8, 10)
 
-    Private s_postThread As Threading.Thread
-
-    ''' <summary>
-    ''' RunOnUiThread after the first control of the process exists on a thread that lives for the
-    ''' whole run. Mono's WindowsFormsSynchronizationContext delivers every Post, whichever thread
-    ''' it was made on, through one Shared control made on the thread that made the first control;
-    ''' were that a test's UI thread, posts would go to a thread that has ended once the test is over.
-    ''' </summary>
-    Public Sub RunOnUi(ByVal action As Action)
-        If s_postThread Is Nothing Then
-            Dim ready As New Threading.ManualResetEvent(False)
-            s_postThread = New Threading.Thread(
-                Sub()
-                    Dim first As New Control
-                    first.CreateControl()
-                    ready.Set()
-                    Application.Run()
-                End Sub)
-            s_postThread.IsBackground = True
-            s_postThread.SetApartmentState(Threading.ApartmentState.STA)
-            s_postThread.Start()
-            ready.WaitOne()
-        End If
-        RunOnUiThread(action)
-    End Sub
-
     ''' <summary>
     ''' A new database file in a folder of its own.
     ''' </summary>
@@ -112,10 +86,7 @@ Friend Module DatabaseTestData
 
     ''' <summary>
     ''' Reads the connected charger's events with the ProgrammerApp and stores them with
-    ''' AddEvents, which marks them as the connected charger's. Runs on a UI thread. The read
-    ''' reports its end from its own thread here, since Mono's WindowsFormsSynchronizationContext
-    ''' posts to the thread that made the process's first control (see RunOnUi), which may be a
-    ''' test's ended UI thread.
+    ''' AddEvents, which marks them as the connected charger's. Runs on a UI thread.
     ''' </summary>
     Public Function ReceiveChargerEvents(ByVal db As QuiQClubDataBase) As QuiqCharger
         Dim chgr As QuiqCharger = NewCharger()
@@ -126,10 +97,7 @@ Friend Module DatabaseTestData
                                                  result = r
                                                  done = True
                                              End Sub
-        Dim context As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
-        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         app.GetEvents()
-        Threading.SynchronizationContext.SetSynchronizationContext(context)
         Assert.True(PumpUntil(Function() done))
         Assert.Equal(ProgrammingResult.Success, result)
         Dim bSys, bChg, bProg As Boolean
@@ -171,7 +139,7 @@ Public Class DatabaseJobsTests
     <Fact>
     Public Sub ClearAllSavesACopyThenEmptiesTheDatabaseAndClearChargerRecordsDeletesTheChosenSerial()
         Dim backup As String = Path.Combine(NewFolder("backup"), "DBall.mdb")
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Using driver As New DialogDriver
                     Dim db As New QuiQClubDataBase(QuiQClubDataBase.GetFileName(), New BackgroundWorker)
@@ -208,7 +176,7 @@ Public Class DatabaseJobsTests
     ''' </summary>
     <Fact>
     Public Sub ImportAllSkipsRecordsAlreadyThereAndImportChargerRecordsTakesTheChosenSerial()
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Using driver As New DialogDriver
                     Dim sourcePath As String = Path.Combine(NewFolder("db"), "seeded.mdb")
@@ -255,7 +223,7 @@ Public Class DatabaseJobsTests
     <Fact>
     Public Sub ExportChargerRecordsWritesTheChosenSerialsRecordsToANewFile()
         Dim target As String = Path.Combine(NewFolder("export"), "export.mdb")
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Using driver As New DialogDriver
                     Dim db As QuiQClubDataBase = NewSeededDatabase()
@@ -289,7 +257,7 @@ Public Class DatabaseJobsTests
     <Fact>
     Public Sub SaveAsCsvWritesEachTableInTheLayoutTheDatabaseTakesBack()
         Dim csv As String = Path.Combine(NewFolder("csv"), "events.csv")
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Using driver As New DialogDriver
                     Dim db As QuiQClubDataBase = NewSeededDatabase()
@@ -330,7 +298,7 @@ Public Class DatabaseJobsTests
     Public Sub EventGridsShowPageCountsHighlightTheConnectedChargerAndSort()
         WithCharger(CHARGER_WITH_EVENTS,
             Sub()
-                RunOnUi(
+                RunOnUiThread(
                     Sub()
                         Dim db As QuiQClubDataBase = NewSeededDatabase()
                         Dim chgr As AbstractCharger = ReceiveChargerEvents(db)
@@ -389,7 +357,7 @@ Public Class DatabaseJobsTests
     ''' </summary>
     <Fact>
     Public Sub DoubleClickShowsTheLatestChargeRecordOfTheSerialOrSaysThereIsNone()
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Using driver As New DialogDriver, form As New Form
                     Dim db As QuiQClubDataBase = NewSeededDatabase()

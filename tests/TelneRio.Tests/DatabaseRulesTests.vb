@@ -74,7 +74,7 @@ Public Class DatabaseRulesTests
     ''' </summary>
     <Fact>
     Public Sub GridPagesKeepFromAtLeastOneAndToNotBelowFrom()
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Dim db As QuiQClubDataBase = NewDatabase()
                 AddChargerEvents(db, "DQCM07777", 5)
@@ -102,7 +102,7 @@ Public Class DatabaseRulesTests
     ''' </summary>
     <Fact>
     Public Sub SerialSelectionRefusesTheDefaultDatabaseAsExportTargetAndImportSource()
-        RunOnUi(
+        RunOnUiThread(
             Sub()
                 Using driver As New DialogDriver
                     Dim db As QuiQClubDataBase = NewSeededDatabase()
