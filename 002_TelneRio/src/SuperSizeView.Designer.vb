@@ -40,7 +40,6 @@ Partial Class SuperSizeView
         Me.AmpHoursToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.InternalTemperatureToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BatteryTemperatureToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.IndicatorLampsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.cbTimeAxis = New System.Windows.Forms.ComboBox()
         Me.lblSetXTime = New System.Windows.Forms.Label()
         Me.lblSetY = New System.Windows.Forms.Label()
@@ -64,7 +63,7 @@ Partial Class SuperSizeView
         '
         'DisplayToolStripMenuItem
         '
-        Me.DisplayToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ChargeToolStripMenuItem, Me.VoltageToolStripMenuItem, Me.VoltageTemperatureCompensatedToolStripMenuItem, Me.CurrentToolStripMenuItem, Me.AmpHoursToolStripMenuItem, Me.InternalTemperatureToolStripMenuItem, Me.BatteryTemperatureToolStripMenuItem, Me.IndicatorLampsToolStripMenuItem})
+        Me.DisplayToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ChargeToolStripMenuItem, Me.VoltageToolStripMenuItem, Me.VoltageTemperatureCompensatedToolStripMenuItem, Me.CurrentToolStripMenuItem, Me.AmpHoursToolStripMenuItem, Me.InternalTemperatureToolStripMenuItem, Me.BatteryTemperatureToolStripMenuItem})
         Me.DisplayToolStripMenuItem.Name = "DisplayToolStripMenuItem"
         Me.DisplayToolStripMenuItem.Size = New System.Drawing.Size(53, 20)
         Me.DisplayToolStripMenuItem.Text = "&Display"
@@ -110,12 +109,6 @@ Partial Class SuperSizeView
         Me.BatteryTemperatureToolStripMenuItem.Name = "BatteryTemperatureToolStripMenuItem"
         Me.BatteryTemperatureToolStripMenuItem.Size = New System.Drawing.Size(251, 22)
         Me.BatteryTemperatureToolStripMenuItem.Text = "&Battery Temperature"
-        '
-        'IndicatorLampsToolStripMenuItem
-        '
-        Me.IndicatorLampsToolStripMenuItem.Name = "IndicatorLampsToolStripMenuItem"
-        Me.IndicatorLampsToolStripMenuItem.Size = New System.Drawing.Size(251, 22)
-        Me.IndicatorLampsToolStripMenuItem.Text = "Indicator &Lamps"
         '
         'cbTimeAxis
         '
@@ -229,7 +222,6 @@ Partial Class SuperSizeView
     Friend WithEvents AmpHoursToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents InternalTemperatureToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BatteryTemperatureToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents IndicatorLampsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cbTimeAxis As System.Windows.Forms.ComboBox
     Friend WithEvents lblSetXTime As System.Windows.Forms.Label
     Friend WithEvents VoltageTemperatureCompensatedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -101,6 +101,7 @@ Public Class SuperSizeView
         InitChart()
         AddHandler m_binLog.MoreDataAvailable, AddressOf MoreChartData
         ResizeDisplay()
+        DisplayLEDIndicators(True)
         m_bDialogInitialized = True
     End Sub
 
@@ -270,10 +271,6 @@ Public Class SuperSizeView
     Private Sub BatteryTemperatureToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BatteryTemperatureToolStripMenuItem.Click
         m_dlgTempBattery = New NumberView(m_dlgMain, m_binLog, BinaryLogging.BinLogEntryType.BatteryTemp)
         m_dlgTempBattery.Show()
-    End Sub
-
-    Private Sub IndicatorLampsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IndicatorLampsToolStripMenuItem.Click
-        DisplayLEDIndicators(True)
     End Sub
 
     Private Sub ResetGraphs()

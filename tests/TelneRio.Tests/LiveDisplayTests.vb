@@ -213,7 +213,6 @@ Public Class LiveDisplayTests
         WithMainDialog(ACTIVE_CHARGE,
             Sub(dlg)
                 Dim view As SuperSizeView = OpenLargeChart(dlg)
-                view.IndicatorLampsToolStripMenuItem.PerformClick()
                 Dim lamps As LEDIndicators = Application.OpenForms.OfType(Of LEDIndicators)().Single()
                 ' Below 80 %: AC on, 80 % flashing, 100 % and fault off.
                 Assert.True(PumpUntil(Function() Shows(lamps.picAC.Image, Global.TelneRio.My.Resources.green_on) AndAlso
@@ -273,9 +272,9 @@ Public Class LiveDisplayTests
 
     <Fact>
     Public Sub ResetDropsTheReadingsBeforeTheTimeReset()
-        RunOnUiThread(
-            Sub()
-                Using view As New SuperSizeView(Nothing, New BinaryLogging, SN, True)
+        WithMainDialog(ACTIVE_CHARGE,
+            Sub(dlg)
+                Using view As New SuperSizeView(dlg, New BinaryLogging, SN, True)
                     view.Show()
                     Dim data As List(Of BinaryLogging.BinLogEntry) = CType(GetPrivate(view, "m_data"), List(Of BinaryLogging.BinLogEntry))
                     For Each offset As Integer In {10, 20, 30, 5, 15}

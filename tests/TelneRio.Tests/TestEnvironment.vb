@@ -108,6 +108,10 @@ Public Module TestEnvironment
                 Catch ex As Exception
                     failure = ex
                 Finally
+                    ' Windows a test left open would meet the next test.
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        f.Close()
+                    Next
                     done.Set()
                 End Try
             End Sub))
