@@ -72,7 +72,7 @@ Partial Public Class MainDialog
             Dim file As String
 
             For Each file In files
-                Dim strParshedFileName As String = file.Substring(file.LastIndexOf("\") + 1)
+                Dim strParshedFileName As String = IO.Path.GetFileName(file)
 
                 Dim fi As New EncFile
 
@@ -362,19 +362,19 @@ Partial Public Class MainDialog
         End If
     End Sub
 
-    Private Sub picLeft_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picLeft_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picLeft.MouseDown
         picLeft.Image = picLeftDown.Image
     End Sub
 
-    Private Sub picLeft_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picLeft_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picLeft.MouseUp
         picLeft.Image = picLeftUp.Image
     End Sub
 
-    Private Sub picRight_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picRight_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picRight.MouseDown
         picRight.Image = picRightDown.Image
     End Sub
 
-    Private Sub picRight_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picRight_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picRight.MouseUp
         picRight.Image = picRightUp.Image
     End Sub
 
@@ -595,34 +595,34 @@ Partial Public Class MainDialog
         End Select
     End Sub
 
-    Private Sub picUp_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picUp_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picUp.MouseDown
         picUp.Image = picUpDown.Image
     End Sub
 
-    Private Sub picUp_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picUp_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picUp.MouseUp
         picUp.Image = picUpUp.Image
     End Sub
 
-    Private Sub lstSoftware_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstSoftware_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstSoftware.Enter
         ' removes any highlights of charger slot if this one gets selected
         lstAlgorithm.SelectedItem = Nothing
         lstCharger.SelectedItem = Nothing
     End Sub
 
-    Private Sub lstAlgorithm_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstAlgorithm_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstAlgorithm.Enter
         ' removes any highlights of charger slot if this one gets selected
         lstSoftware.SelectedItem = Nothing
         lstCharger.SelectedItem = Nothing
     End Sub
 
-    Private Sub lstCharger_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstCharger_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstCharger.Enter
         ' removes any highlights of charger slot if this one gets selected
         lstAlgorithm.SelectedItem = Nothing
         lstSoftware.SelectedItem = Nothing
     End Sub
 
 
-    Private Sub txtFolder_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtFolder_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFolder.TextChanged
         GetFileList(txtFolder.Text)
     End Sub
 
@@ -637,7 +637,7 @@ Partial Public Class MainDialog
             Trace.WriteLine(ex.Message)
         End Try
     End Sub
-    Private Sub lstCharger_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstCharger_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstCharger.SelectedIndexChanged
         UpdateSelAlgInfo()
 
         ' added to change the selection and verify the default

@@ -36,6 +36,11 @@ Partial Public Class MainDialog
 
             Case ProgrammingResult.Success
 
+                ' After an event read (GetEvents) the events received go into the local database.
+                If lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerCommunicating Then
+                    m_db.AddEvents(CType(charger, QuiqCharger), DateTime.Now, lastStatus.SerialNumber, Application.ProductVersion, False, False, False)
+                    RefreshGridViews()
+                End If
                 If DoSetDefaultAlg Then
                     Me.Cursor = Cursors.WaitCursor()
                     ' The flag must be set before the timer starts so the first tick sees a

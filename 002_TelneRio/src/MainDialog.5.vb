@@ -804,7 +804,6 @@ Partial Public Class MainDialog
         Me.lstAlgorithm.Name = "lstAlgorithm"
         Me.lstAlgorithm.SelectionMode = System.Windows.Forms.SelectionMode.MultiExtended
         Me.lstAlgorithm.Size = New System.Drawing.Size(510, LISTALGBOX_X)
-        Me.lstAlgorithm.Sorted = True
         Me.lstAlgorithm.TabIndex = 3
         '
         'lblAlgorithm

@@ -38,7 +38,7 @@ Partial Public Class MainDialog
 
 #Region "Private Keyboard Handlers"
 
-    Private Sub lstAlgorithm_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstAlgorithm_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstAlgorithm.SelectedIndexChanged
 
         Dim cnt As Integer
         cnt = lstAlgorithm.SelectedItems.Count
@@ -51,20 +51,20 @@ Partial Public Class MainDialog
 
     End Sub
 
-    Private Sub lstCharger_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub lstCharger_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstCharger.KeyDown
 
-        ' KeyValue 17 is the Ctrl key and 65 is the A key. Ctrl+A is noted on key down, and the
-        ' list is selected on key up.
-        If e.KeyValue = 17 Then
+        ' KeyCode 17 is the Ctrl key and 65 is the A key (under Mono KeyValue also carries the
+        ' modifier bits). Ctrl+A is noted on key down, and the list is selected on key up.
+        If e.KeyCode = 17 Then
             m_bCtrlChargerDown = True
         End If
-        If m_bCtrlChargerDown = True AndAlso e.KeyValue = 65 Then
+        If m_bCtrlChargerDown = True AndAlso e.KeyCode = 65 Then
             m_bChargerAll = True
         End If
 
     End Sub
 
-    Private Sub lstCharger_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub lstCharger_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstCharger.KeyUp
 
         ' The flag is cleared before selecting, so one Ctrl+A press selects the whole list only
         ' once.
@@ -85,18 +85,18 @@ Partial Public Class MainDialog
 
     End Sub
 
-    Private Sub lstAlgorithm_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub lstAlgorithm_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstAlgorithm.KeyDown
 
-        If e.KeyValue = 17 Then
+        If e.KeyCode = 17 Then
             m_bCtrlAlgorithmDown = True
         End If
-        If m_bCtrlAlgorithmDown = True AndAlso e.KeyValue = 65 Then
+        If m_bCtrlAlgorithmDown = True AndAlso e.KeyCode = 65 Then
             m_bAlgorithmAll = True
         End If
 
     End Sub
 
-    Private Sub lstAlgorithm_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub lstAlgorithm_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstAlgorithm.KeyUp
 
         If m_bCtrlAlgorithmDown = True AndAlso e.KeyValue = 17 Then
             m_bCtrlAlgorithmDown = False
