@@ -4,39 +4,8 @@
 ' the thread that started them (the UI thread), as a BackgroundWorker's ProgressChanged does.
 
 Imports System.Threading
-Imports System.Windows.Forms
 
 Namespace TorvaNo.Communications
-
-    ''' <summary>
-    ''' Posts callbacks to the UI thread that asked for it, through a control of that thread. (Mono's
-    ''' WindowsFormsSynchronizationContext posts through one control made on the first thread that
-    ''' used it, so in a process whose first UI thread has ended the callbacks would never run.)
-    ''' </summary>
-    Friend NotInheritable Class UiThreadContext
-        Inherits SynchronizationContext
-
-        <ThreadStatic()> Private Shared s_current As UiThreadContext
-        Private ReadOnly m_control As New Control
-
-        Private Sub New()
-            m_control.CreateControl()
-        End Sub
-
-        ''' <summary>
-        ''' The context of the calling thread; Nothing when that thread has no synchronization
-        ''' context (callbacks then run on the worker thread).
-        ''' </summary>
-        Friend Shared Function ForCurrentThread() As SynchronizationContext
-            If SynchronizationContext.Current Is Nothing Then Return Nothing
-            If s_current Is Nothing Then s_current = New UiThreadContext
-            Return s_current
-        End Function
-
-        Public Overrides Sub Post(ByVal d As SendOrPostCallback, ByVal state As Object)
-            m_control.BeginInvoke(d, New Object() {state})
-        End Sub
-    End Class
 
     ''' <summary>
     ''' Reads the charger's status about once a second while started.
@@ -74,7 +43,7 @@ Namespace TorvaNo.Communications
         ''' Starts (or resumes) polling; the first read follows at once.
         ''' </summary>
         Public Sub StartWork()
-            m_context = UiThreadContext.ForCurrentThread()
+            m_context = SynchronizationContext.Current
             Interlocked.Increment(m_nGeneration)
             m_bWorking = True
             If m_thread Is Nothing Then
@@ -284,7 +253,7 @@ Namespace TorvaNo.Communications
         ''' delegate it is given.
         ''' </summary>
         Private Sub StartJob(ByVal job As Func(Of Action(Of Integer, ChargerStatus), ProgrammingResult))
-            Dim context As SynchronizationContext = UiThreadContext.ForCurrentThread()
+            Dim context As SynchronizationContext = SynchronizationContext.Current
             m_bCancel = False
             Dim post As Action(Of SendOrPostCallback) = Sub(callback)
                                                             If m_bCancel Then Return

@@ -44,7 +44,7 @@ Friend Module ChargerWindow
     ''' <summary>
     ''' The records of one kind (SLOT, CHARGEEVENT, SYSTEMEVENT, PROGRAMEVENT) the charger holds.
     ''' </summary>
-    Public Function Records(ByVal file As String, ByVal kind As String) As String()
+    Public Function ChargerRecords(ByVal file As String, ByVal kind As String) As String()
         Return IO.File.ReadAllLines(file).Where(Function(l) l.StartsWith(kind & " ")).ToArray()
     End Function
 
@@ -60,7 +60,7 @@ Friend Module ChargerWindow
     ''' The algorithm IDs in the charger's valid slots, the default one marked with a "*".
     ''' </summary>
     Public Function Algorithms(ByVal file As String) As String()
-        Return Records(file, "SLOT").Where(Function(s) s.Contains(" valid=1")).
+        Return ChargerRecords(file, "SLOT").Where(Function(s) s.Contains(" valid=1")).
             Select(Function(s) System.Text.RegularExpressions.Regex.Match(s, " id=(\d+)").Groups(1).Value & If(s.Contains(" selected=1"), "*", "")).ToArray()
     End Function
 
@@ -245,7 +245,7 @@ Public Class ChargerJobsTests
                 WaitFor(Function() Algorithms(file).Contains("40*"))
                 WaitFor(Function() dlg.lblProgramming.Text = "Done." AndAlso dlg.txtStatus.Text.StartsWith("Connected"))
                 Assert.Equal({"21", "40*"}, Algorithms(file).OrderBy(Function(a) a).ToArray())
-                Assert.Single(Records(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=64") AndAlso r.Contains("nAlgID=40"))
+                Assert.Single(ChargerRecords(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=64") AndAlso r.Contains("nAlgID=40"))
 
                 dlg.lstAlgorithm.ClearSelected()
                 dlg.lstSoftware.SelectedIndex = 0
@@ -299,9 +299,9 @@ Public Class ChargerJobsTests
                 Sub(dlg, driver, file)
                     driver.MessageBoxAnswer = DialogResult.Yes
                     CallPrivate(dlg, "ClearSystemEvents_Click", Nothing, EventArgs.Empty)
-                    Assert.Empty(Records(file, "SYSTEMEVENT"))
+                    Assert.Empty(ChargerRecords(file, "SYSTEMEVENT"))
                     CallPrivate(dlg, "ClearChargeEventsToolStrip_Click", Nothing, EventArgs.Empty)
-                    Assert.Empty(Records(file, "CHARGEEVENT"))
+                    Assert.Empty(ChargerRecords(file, "CHARGEEVENT"))
                     Assert.Equal(2, driver.Messages.Count)
                     Assert.All(driver.Messages, Sub(m) Assert.Contains("(S/N: DQCM07777)", m))
 
@@ -321,7 +321,7 @@ Public Class ChargerJobsTests
                             Return True
                         End Function)
                     CallPrivate(dlg, "NewBatteryToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-                    Assert.Single(Records(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT777"))
+                    Assert.Single(ChargerRecords(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT777"))
                     Assert.Equal(2, driver.Messages.Count)
                 End Sub)
         Finally
@@ -351,9 +351,9 @@ Public Class ChargerJobsTests
                     End Function)
                 CallPrivate(dlg, "DownloadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
                 Assert.Equal("DQCM08888", Scalar(file, "SERIAL"))
-                Assert.Single(Records(file, "CHARGEEVENT"), Function(r) r.Contains("nEventNumber=1 ") AndAlso r.Contains("nAmpHours=123"))
-                Assert.Single(Records(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT888"))
-                Assert.Empty(Records(file, "PROGRAMEVENT"))
+                Assert.Single(ChargerRecords(file, "CHARGEEVENT"), Function(r) r.Contains("nEventNumber=1 ") AndAlso r.Contains("nAmpHours=123"))
+                Assert.Single(ChargerRecords(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT888"))
+                Assert.Empty(ChargerRecords(file, "PROGRAMEVENT"))
             End Sub)
     End Sub
 

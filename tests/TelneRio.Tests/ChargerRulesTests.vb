@@ -44,7 +44,7 @@ Public Class ChargerRulesTests
                 CallPrivate(dlg, "picUp_Click", Nothing, EventArgs.Empty)
                 Assert.Contains("123*", Algorithms(file))
                 Assert.Equal({"nAlgID=7 nAlgVerMajor=10 nAlgVerMinor=2", "nAlgID=123 nAlgVerMajor=12 nAlgVerMinor=34"},
-                             Records(file, "SYSTEMEVENT").Select(Function(r) r.Substring(r.IndexOf("nAlgID="))).ToArray())
+                             ChargerRecords(file, "SYSTEMEVENT").Select(Function(r) r.Substring(r.IndexOf("nAlgID="))).ToArray())
             End Sub)
     End Sub
 
