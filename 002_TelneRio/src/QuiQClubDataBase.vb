@@ -474,7 +474,7 @@ Public Class QuiQClubDataBase
     ''' The working database sits next to the executable, and FileOverwrite copies from this path.
     ''' </summary>
     Public Shared Function GetFileName() As String
-        GetFileName = Application.StartupPath + "\" + "TelneRioDB.mdb"
+        GetFileName = IO.Path.Combine(Application.StartupPath, "TelneRioDB.mdb")
         Trace.WriteLine(GetFileName)
     End Function
 
