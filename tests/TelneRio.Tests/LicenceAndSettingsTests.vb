@@ -1,6 +1,5 @@
 Imports System.Globalization
 Imports System.Text
-Imports System.Threading
 Imports Microsoft.Win32
 
 ''' <summary>
@@ -13,28 +12,6 @@ Public Class LicenceAndSettingsTests
     ' The program's key, spelled as the program spells it (Mono keeps one cache per spelling).
     Private Const KEY_PATH As String = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
     Private Shared ReadOnly SETTINGS() As String = {"Registration", "OnlineDBDisclaimer", "UserAutoUpload", "UserAutoDownload"}
-
-    ''' <summary>
-    ''' Mono's WindowsFormsSynchronizationContext sends every Post, for the whole run, to the thread
-    ''' that first made one, and RunOnUiThread's threads end with their test. So that tests run
-    ''' after these still get the charger's status posted, the first one is made here, on a thread
-    ''' that pumps messages for the rest of the run (when no test has made one before).
-    ''' </summary>
-    Private Shared ReadOnly s_postThread As Thread = StartPostThread()
-
-    Private Shared Function StartPostThread() As Thread
-        Dim started As New ManualResetEvent(False)
-        Dim thread As New Thread(Sub()
-                                     SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                     started.Set()
-                                     Application.Run()
-                                 End Sub)
-        thread.IsBackground = True
-        thread.SetApartmentState(ApartmentState.STA)
-        thread.Start()
-        started.WaitOne()
-        Return thread
-    End Function
 
     Public Sub New()
         Prepare()
