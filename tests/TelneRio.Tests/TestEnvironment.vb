@@ -78,6 +78,7 @@ Public Module TestEnvironment
     End Function
 
     Private s_uiControl As Control
+    Private s_uiStuck As Boolean
 
     ''' <summary>
     ''' Runs the action on the tests' UI thread and rethrows what it threw. Fails when it takes
@@ -87,18 +88,30 @@ Public Module TestEnvironment
     Public Sub RunOnUiThread(ByVal action As Action, Optional ByVal timeoutSeconds As Integer = 60)
         If s_uiControl Is Nothing Then
             Dim ready As New ManualResetEvent(False)
+            Dim startFailure As Exception = Nothing
             Dim thread As New Thread(
                 Sub()
-                    s_uiControl = New Control()
-                    s_uiControl.Handle.ToString()
-                    ready.Set()
+                    Try
+                        Dim control As New Control()
+                        control.Handle.ToString()
+                        s_uiControl = control
+                    Catch ex As Exception
+                        ' No display, say: every test that needs the window system fails at once.
+                        startFailure = ex
+                        Return
+                    Finally
+                        ready.Set()
+                    End Try
                     Application.Run()
                 End Sub)
             thread.SetApartmentState(ApartmentState.STA)
             thread.IsBackground = True
             thread.Start()
-            ready.WaitOne()
+            If Not ready.WaitOne(TimeSpan.FromSeconds(timeoutSeconds)) OrElse s_uiControl Is Nothing Then
+                Throw New InvalidOperationException("The UI thread did not start (DISPLAY=" & Environment.GetEnvironmentVariable("DISPLAY") & ").", startFailure)
+            End If
         End If
+        If s_uiStuck Then Throw New TimeoutException("The UI thread is still held by an earlier test.")
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEvent(False)
         s_uiControl.BeginInvoke(New MethodInvoker(
@@ -116,6 +129,7 @@ Public Module TestEnvironment
                 End Try
             End Sub))
         If Not done.WaitOne(TimeSpan.FromSeconds(timeoutSeconds)) Then
+            s_uiStuck = True
             Throw New TimeoutException("The UI thread did not finish in " & timeoutSeconds & " s.")
         End If
         If failure IsNot Nothing Then
