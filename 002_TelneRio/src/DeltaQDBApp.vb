@@ -106,7 +106,7 @@ Public Class DeltaQDBApp
     ''' this computer's name. Returns at once; waits for a job already running.
     ''' </summary>
     Public Sub UploadFromDeltaQDBAsync()
-        StartJob(AddressOf Upload, False)
+        StartJob(Sub(token As CancellationToken) RunServerJob(token, "Upload", AddressOf Upload), False)
     End Sub
 
     ''' <summary>
@@ -123,7 +123,7 @@ Public Class DeltaQDBApp
             End If
         Next
 
-        StartJob(Sub(token As CancellationToken) Download(listSN, token), False)
+        StartJob(Sub(token As CancellationToken) RunServerJob(token, "Download", Function(cn, t) Download(cn, listSN, t)), False)
     End Sub
 
     ''' <summary>
@@ -206,7 +206,13 @@ Public Class DeltaQDBApp
         End If
     End Sub
 
-    Private Sub Upload(ByVal token As CancellationToken)
+    ''' <summary>
+    ''' Runs an upload or download (strAction "Upload" or "Download") on a new connection and ends
+    ''' it: job returns the text that reports its end, or Nothing when it was cancelled; an
+    ''' exception is reported as "<strAction> failed: ...". Completes with Success only when job
+    ''' ran to its end.
+    ''' </summary>
+    Private Sub RunServerJob(ByVal token As CancellationToken, ByVal strAction As String, ByVal job As Func(Of MySqlConnection, CancellationToken, String))
         Dim cn As MySqlConnection = OpenConnection(token)
         If cn Is Nothing Then
             Complete(token, ProgrammingResult.NoChargerConnected)
@@ -215,101 +221,90 @@ Public Class DeltaQDBApp
 
         Dim result As ProgrammingResult = ProgrammingResult.NoChargerConnected
         Try
-            Dim listSystemEvents As New List(Of QuiQClubDataBase.SystemEventStruct)
-            Dim listChargeEvents As New List(Of QuiQClubDataBase.ChargeEventStruct)
+            Dim strDone As String = job(cn, token)
+            If strDone Is Nothing Then Return
+            Report(token, 100, strDone)
+            result = ProgrammingResult.Success
+        Catch ex As Exception
+            Trace.WriteLine(ex.Message)
+            Report(token, 0, strAction & " failed: " & ex.Message)
+        Finally
+            cn.Dispose()
+        End Try
+
+        Complete(token, result)
+    End Sub
+
+    Private Function Upload(ByVal cn As MySqlConnection, ByVal token As CancellationToken) As String
+        Dim listSystemEvents As New List(Of QuiQClubDataBase.SystemEventStruct)
+        Dim listChargeEvents As New List(Of QuiQClubDataBase.ChargeEventStruct)
+        SyncLock m_db
+            m_db.GetAllSystemEvents(listSystemEvents)
+            m_db.GetAllChargeEvents(listChargeEvents)
+        End SyncLock
+
+        Dim nTotal As Integer = listSystemEvents.Count + listChargeEvents.Count
+        Dim nDone As Integer = 0
+        Dim nNew As Integer = 0
+        Dim hostname As String = GetHostname()
+        Report(token, 0, "Uploading...")
+
+        Dim cmdSystem As MySqlCommand = CreateInsertCommand(cn, CHGSYSTEM_TABLE_NAME, SYSTEM_EVENT_COLUMNS, hostname)
+        For Each se As QuiQClubDataBase.SystemEventStruct In listSystemEvents
+            If token.IsCancellationRequested Then Return Nothing
+            nNew += ExecuteInsert(cmdSystem, SystemEventValues(se))
+            nDone += 1
+            ReportCount(token, nDone, nTotal, "Uploading")
+        Next
+
+        Dim cmdCharge As MySqlCommand = CreateInsertCommand(cn, CHGEVENT_TABLE_NAME, CHARGE_EVENT_COLUMNS, hostname)
+        For Each ce As QuiQClubDataBase.ChargeEventStruct In listChargeEvents
+            If token.IsCancellationRequested Then Return Nothing
+            nNew += ExecuteInsert(cmdCharge, ChargeEventValues(ce))
+            nDone += 1
+            ReportCount(token, nDone, nTotal, "Uploading")
+        Next
+
+        Return String.Format("Upload done: {0} of {1} events were new.", nNew, nTotal)
+    End Function
+
+    Private Function Download(ByVal cn As MySqlConnection, ByVal listSN As List(Of String), ByVal token As CancellationToken) As String
+        Report(token, 0, "Downloading...")
+        Dim rowsSystem As List(Of String()) = ReadServerRows(cn, CHGSYSTEM_TABLE_NAME, SYSTEM_EVENT_COLUMNS, listSN)
+        Dim rowsCharge As List(Of String()) = ReadServerRows(cn, CHGEVENT_TABLE_NAME, CHARGE_EVENT_COLUMNS, listSN)
+
+        Dim nTotal As Integer = rowsSystem.Count + rowsCharge.Count
+        Dim nDone As Integer = 0
+        Dim nNew As Integer = 0
+
+        ' As in QuiQClubDataBase.AddDatabase: system events first, each added only when the
+        ' local duplicate test does not find it.
+        Dim sysEvent As New QuiQClubDataBase.SystemEventStruct
+        For Each vals() As String In rowsSystem
+            If token.IsCancellationRequested Then Return Nothing
             SyncLock m_db
-                m_db.GetAllSystemEvents(listSystemEvents)
-                m_db.GetAllChargeEvents(listChargeEvents)
+                If m_db.ParseSystemEvents(sysEvent, vals) AndAlso Not m_db.IsSystemEventDuplicate(sysEvent) Then
+                    If m_db.AddSystemEvent(sysEvent) Then nNew += 1
+                End If
             End SyncLock
+            nDone += 1
+            ReportCount(token, nDone, nTotal, "Downloading")
+        Next
 
-            Dim nTotal As Integer = listSystemEvents.Count + listChargeEvents.Count
-            Dim nDone As Integer = 0
-            Dim nNew As Integer = 0
-            Dim hostname As String = GetHostname()
-            Report(token, 0, "Uploading...")
+        Dim chgEvent As New QuiQClubDataBase.ChargeEventStruct
+        For Each vals() As String In rowsCharge
+            If token.IsCancellationRequested Then Return Nothing
+            SyncLock m_db
+                If m_db.ParseChargeEvents(chgEvent, vals) AndAlso Not m_db.IsChargeEventDuplicate(chgEvent) Then
+                    If m_db.AddChargeEvent(chgEvent) Then nNew += 1
+                End If
+            End SyncLock
+            nDone += 1
+            ReportCount(token, nDone, nTotal, "Downloading")
+        Next
 
-            Dim cmdSystem As MySqlCommand = CreateInsertCommand(cn, CHGSYSTEM_TABLE_NAME, SYSTEM_EVENT_COLUMNS, hostname)
-            For Each se As QuiQClubDataBase.SystemEventStruct In listSystemEvents
-                If token.IsCancellationRequested Then Return
-                nNew += ExecuteInsert(cmdSystem, SystemEventValues(se))
-                nDone += 1
-                ReportCount(token, nDone, nTotal, "Uploading")
-            Next
-
-            Dim cmdCharge As MySqlCommand = CreateInsertCommand(cn, CHGEVENT_TABLE_NAME, CHARGE_EVENT_COLUMNS, hostname)
-            For Each ce As QuiQClubDataBase.ChargeEventStruct In listChargeEvents
-                If token.IsCancellationRequested Then Return
-                nNew += ExecuteInsert(cmdCharge, ChargeEventValues(ce))
-                nDone += 1
-                ReportCount(token, nDone, nTotal, "Uploading")
-            Next
-
-            Report(token, 100, String.Format("Upload done: {0} of {1} events were new.", nNew, nTotal))
-            result = ProgrammingResult.Success
-        Catch ex As Exception
-            Trace.WriteLine(ex.Message)
-            Report(token, 0, "Upload failed: " & ex.Message)
-        Finally
-            cn.Dispose()
-        End Try
-
-        Complete(token, result)
-    End Sub
-
-    Private Sub Download(ByVal listSN As List(Of String), ByVal token As CancellationToken)
-        Dim cn As MySqlConnection = OpenConnection(token)
-        If cn Is Nothing Then
-            Complete(token, ProgrammingResult.NoChargerConnected)
-            Return
-        End If
-
-        Dim result As ProgrammingResult = ProgrammingResult.NoChargerConnected
-        Try
-            Report(token, 0, "Downloading...")
-            Dim rowsSystem As List(Of String()) = ReadServerRows(cn, CHGSYSTEM_TABLE_NAME, SYSTEM_EVENT_COLUMNS, listSN)
-            Dim rowsCharge As List(Of String()) = ReadServerRows(cn, CHGEVENT_TABLE_NAME, CHARGE_EVENT_COLUMNS, listSN)
-
-            Dim nTotal As Integer = rowsSystem.Count + rowsCharge.Count
-            Dim nDone As Integer = 0
-            Dim nNew As Integer = 0
-
-            ' As in QuiQClubDataBase.AddDatabase: system events first, each added only when the
-            ' local duplicate test does not find it.
-            Dim sysEvent As New QuiQClubDataBase.SystemEventStruct
-            For Each vals() As String In rowsSystem
-                If token.IsCancellationRequested Then Return
-                SyncLock m_db
-                    If m_db.ParseSystemEvents(sysEvent, vals) AndAlso Not m_db.IsSystemEventDuplicate(sysEvent) Then
-                        If m_db.AddSystemEvent(sysEvent) Then nNew += 1
-                    End If
-                End SyncLock
-                nDone += 1
-                ReportCount(token, nDone, nTotal, "Downloading")
-            Next
-
-            Dim chgEvent As New QuiQClubDataBase.ChargeEventStruct
-            For Each vals() As String In rowsCharge
-                If token.IsCancellationRequested Then Return
-                SyncLock m_db
-                    If m_db.ParseChargeEvents(chgEvent, vals) AndAlso Not m_db.IsChargeEventDuplicate(chgEvent) Then
-                        If m_db.AddChargeEvent(chgEvent) Then nNew += 1
-                    End If
-                End SyncLock
-                nDone += 1
-                ReportCount(token, nDone, nTotal, "Downloading")
-            Next
-
-            Report(token, 100, String.Format("Download done: {0} of {1} events were new.", nNew, nTotal))
-            result = ProgrammingResult.Success
-        Catch ex As Exception
-            Trace.WriteLine(ex.Message)
-            Report(token, 0, "Download failed: " & ex.Message)
-        Finally
-            cn.Dispose()
-        End Try
-
-        Complete(token, result)
-    End Sub
+        Return String.Format("Download done: {0} of {1} events were new.", nNew, nTotal)
+    End Function
 
     ''' <summary>
     ''' Reports only when the percentage changes, so a large table does not Invoke the UI for every
@@ -394,8 +389,7 @@ Public Class DeltaQDBApp
     ''' </summary>
     Private Function DownloadTimeValue(ByVal timeUpload As String) As Object
         Dim dt As DateTime
-        If DateTime.TryParseExact(timeUpload, "yyyy-MM-dd HH.mm.ss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dt) _
-            OrElse DateTime.TryParse(timeUpload, dt) Then
+        If QuiQClubDataBase.ExtractTime(dt, timeUpload) Then
             Return dt
         End If
         Return timeUpload

@@ -110,7 +110,7 @@ Public Class GenerateCSVDlg
         For i As Integer = 1 To arrLines.Length - 1
             Dim vals() As String = arrLines(i).Split(","c)
             Dim dt As DateTime
-            If DateTime.TryParse(vals(nTimeCol), Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, dt) Then
+            If QuiQClubDataBase.ExtractTime(dt, vals(nTimeCol)) Then
                 vals(nTimeCol) = m_db.GetTimeString(dt)
                 arrLines(i) = String.Join(",", vals)
             End If

@@ -112,7 +112,7 @@ Imports TorvaNo.Communications
     ''' Low byte of nVer is the minor part and the rest is the major part, e.g. nID 5, nVer 515
     ''' gives "5-v2.03"; both zero give "-".
     ''' </summary>
-    Protected Function GetAlgIDVerString(ByVal nID As Integer, ByVal nVer As Integer) As String
+    Protected Friend Shared Function GetAlgIDVerString(ByVal nID As Integer, ByVal nVer As Integer) As String
         Dim strRetVal As String = "ERROR"
         Try
             If (nID = 0 And nVer = 0) Then

@@ -47,13 +47,7 @@ Public Class frmChargerSummary
 
             AddLine(tlpLastCharge, "HDCOL_EVENT_NUM", .nEventNum)
             AddLine(tlpLastCharge, "HDCOL_TIMEDOWNLOAD", .timeUpload)
-            ' Algorithm as "ID-vM.mm" from the version packed as major * 256 + minor; "-" when
-            ' both are zero.
-            If .nAlgID = 0 AndAlso .nAlgVer = 0 Then
-                AddLine(tlpLastCharge, "HDCOL_ALG_IDVER", SortedDataGridView.FIELD_NOTAPPLICABLE)
-            Else
-                AddLine(tlpLastCharge, "HDCOL_ALG_IDVER", String.Format("{0:D}-v{1:D1}.{2:D2}", .nAlgID, .nAlgVer \ 256, .nAlgVer And 255))
-            End If
+            AddLine(tlpLastCharge, "HDCOL_ALG_IDVER", SortedDataGridView.GetAlgIDVerString(.nAlgID, .nAlgVer))
             ' Duration in hours to five decimals, as in the grids.
             AddLine(tlpLastCharge, "HDCOL_CHARGEDURSEC", String.Format("{0:F5}", .nChgDurationSec / NUMSECSINHOUR))
             AddLine(tlpLastCharge, "HDCOL_CHARGE_AH", String.Format("{0:F2}", TorvaNo.Utilities.Q2(.nChgAH)))
