@@ -98,7 +98,7 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
         Private Sub PaintLegend(ByVal g As Graphics, ByVal chartLegend As Legend, ByRef rect As Rectangle)
             Dim entries As New List(Of Series)
             For Each chartSeries As Series In Series
-                If chartSeries.IsVisibleInLegend AndAlso FindLegend(chartSeries) Is chartLegend Then
+                If chartSeries.IsVisibleInLegend AndAlso Legends.FindByNameOrFirst(chartSeries.Legend) Is chartLegend Then
                     entries.Add(chartSeries)
                 End If
             Next
@@ -143,7 +143,7 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
         Private Sub PaintChartArea(ByVal g As Graphics, ByVal area As ChartArea, ByVal bounds As Rectangle)
             Dim areaSeries As New List(Of Series)
             For Each chartSeries As Series In Series
-                If FindChartArea(chartSeries) Is area Then
+                If ChartAreas.FindByNameOrFirst(chartSeries.ChartArea) Is area Then
                     areaSeries.Add(chartSeries)
                 End If
             Next
@@ -191,42 +191,18 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
 
             ' Grid lines across the plot, tick marks outside its left and bottom edges.
             For Each grid As Grid In New Grid() {area.AxisX.MinorGrid, area.AxisX.MajorGrid}
-                If grid.Enabled Then
-                    Using pen As New Pen(grid.LineColor)
-                        For Each dPos As Double In GetPositions(grid, dXMin, dXMax, dXStep)
-                            g.DrawLine(pen, toX(dPos), plot.Top, toX(dPos), plot.Bottom)
-                        Next
-                    End Using
-                End If
+                PaintMarks(grid, dXMin, dXMax, dXStep, Sub(pen, dPos) g.DrawLine(pen, toX(dPos), plot.Top, toX(dPos), plot.Bottom))
             Next
             For Each grid As Grid In New Grid() {area.AxisY.MinorGrid, area.AxisY.MajorGrid}
-                If grid.Enabled Then
-                    Using pen As New Pen(grid.LineColor)
-                        For Each dPos As Double In GetPositions(grid, dYMin, dYMax, dYStep)
-                            g.DrawLine(pen, plot.Left, toY(dPos), plot.Right, toY(dPos))
-                        Next
-                    End Using
-                End If
+                PaintMarks(grid, dYMin, dYMax, dYStep, Sub(pen, dPos) g.DrawLine(pen, plot.Left, toY(dPos), plot.Right, toY(dPos)))
             Next
             For Each tick As TickMark In New TickMark() {area.AxisX.MinorTickMark, area.AxisX.MajorTickMark}
-                If tick.Enabled Then
-                    Dim nLength As Integer = If(tick Is area.AxisX.MajorTickMark, MAJOR_TICK, MINOR_TICK)
-                    Using pen As New Pen(tick.LineColor)
-                        For Each dPos As Double In GetPositions(tick, dXMin, dXMax, dXStep)
-                            g.DrawLine(pen, toX(dPos), plot.Bottom, toX(dPos), plot.Bottom + nLength)
-                        Next
-                    End Using
-                End If
+                Dim nLength As Integer = If(tick Is area.AxisX.MajorTickMark, MAJOR_TICK, MINOR_TICK)
+                PaintMarks(tick, dXMin, dXMax, dXStep, Sub(pen, dPos) g.DrawLine(pen, toX(dPos), plot.Bottom, toX(dPos), plot.Bottom + nLength))
             Next
             For Each tick As TickMark In New TickMark() {area.AxisY.MinorTickMark, area.AxisY.MajorTickMark}
-                If tick.Enabled Then
-                    Dim nLength As Integer = If(tick Is area.AxisY.MajorTickMark, MAJOR_TICK, MINOR_TICK)
-                    Using pen As New Pen(tick.LineColor)
-                        For Each dPos As Double In GetPositions(tick, dYMin, dYMax, dYStep)
-                            g.DrawLine(pen, plot.Left - nLength, toY(dPos), plot.Left, toY(dPos))
-                        Next
-                    End Using
-                End If
+                Dim nLength As Integer = If(tick Is area.AxisY.MajorTickMark, MAJOR_TICK, MINOR_TICK)
+                PaintMarks(tick, dYMin, dYMax, dYStep, Sub(pen, dPos) g.DrawLine(pen, plot.Left - nLength, toY(dPos), plot.Left, toY(dPos)))
             Next
             g.DrawLine(Pens.Black, plot.Left, plot.Top, plot.Left, plot.Bottom)
             g.DrawLine(Pens.Black, plot.Left, plot.Bottom, plot.Right, plot.Bottom)
@@ -276,31 +252,24 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
             g.Restore(clipState)
         End Sub
 
+        ''' <summary>
+        ''' Draws one line per position of an enabled grid or tick mark, in its colour.
+        ''' </summary>
+        Private Sub PaintMarks(ByVal mark As Grid, ByVal dMin As Double, ByVal dMax As Double, ByVal dStep As Double, ByVal drawLine As Action(Of Pen, Double))
+            If mark.Enabled Then
+                Using pen As New Pen(mark.LineColor)
+                    For Each dPos As Double In GetPositions(mark, dMin, dMax, dStep)
+                        drawLine(pen, dPos)
+                    Next
+                End Using
+            End If
+        End Sub
+
         Private Sub PaintMarker(ByVal g As Graphics, ByVal markerColor As Color, ByVal x As Single, ByVal y As Single)
             Using brush As New SolidBrush(markerColor)
                 g.FillEllipse(brush, x - MARKER_SIZE / 2.0F, y - MARKER_SIZE / 2.0F, MARKER_SIZE, MARKER_SIZE)
             End Using
         End Sub
-
-        ''' <summary>
-        ''' The series' legend, or the first legend when the series names none.
-        ''' </summary>
-        Private Function FindLegend(ByVal chartSeries As Series) As Legend
-            If chartSeries.Legend = "" Then
-                Return If(Legends.Count > 0, Legends(0), Nothing)
-            End If
-            Return Legends.FindByName(chartSeries.Legend)
-        End Function
-
-        ''' <summary>
-        ''' The series' chart area, or the first area when the series names none.
-        ''' </summary>
-        Private Function FindChartArea(ByVal chartSeries As Series) As ChartArea
-            If chartSeries.ChartArea = "" Then
-                Return If(ChartAreas.Count > 0, ChartAreas(0), Nothing)
-            End If
-            Return ChartAreas.FindByName(chartSeries.ChartArea)
-        End Function
 
         ''' <summary>
         ''' The axis' Minimum and Maximum; either one left at NaN comes from the points, with the
@@ -310,13 +279,15 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
                              ByRef dMin As Double, ByRef dMax As Double)
             Dim dDataMin As Double = 0.0
             Dim dDataMax As Double = 0.0
-            For Each chartSeries As Series In areaSeries
-                For Each pt As DataPoint In chartSeries.Points
-                    Dim dVal As Double = If(bX, pt.XValue, pt.YValues(0))
-                    dDataMin = Math.Min(dDataMin, dVal)
-                    dDataMax = Math.Max(dDataMax, dVal)
+            If Double.IsNaN(axis.Minimum) OrElse Double.IsNaN(axis.Maximum) Then
+                For Each chartSeries As Series In areaSeries
+                    For Each pt As DataPoint In chartSeries.Points
+                        Dim dVal As Double = If(bX, pt.XValue, pt.YValues(0))
+                        dDataMin = Math.Min(dDataMin, dVal)
+                        dDataMax = Math.Max(dDataMax, dVal)
+                    Next
                 Next
-            Next
+            End If
             dMin = If(Double.IsNaN(axis.Minimum), dDataMin, axis.Minimum)
             dMax = If(Double.IsNaN(axis.Maximum), dDataMax, axis.Maximum)
             If dMax <= dMin Then

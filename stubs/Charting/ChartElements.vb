@@ -116,6 +116,16 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
             Return Nothing
         End Function
 
+        ''' <summary>
+        ''' The element with this name; for "" the first element (Nothing when there is none).
+        ''' </summary>
+        Friend Function FindByNameOrFirst(ByVal name As String) As T
+            If name = "" Then
+                Return If(Count > 0, Me(0), Nothing)
+            End If
+            Return FindByName(name)
+        End Function
+
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
             If FindByName(item.Name) IsNot Nothing Then
                 Throw New ArgumentException(String.Format("A chart element with the name '{0}' already exists in the '{1}'.", item.Name, Me.GetType().Name))

@@ -191,7 +191,7 @@ Namespace TorvaNo.Communications
         Public ChargeEvents As New List(Of QuiqCharger.RawChargeEvent)
         Public SystemEvents As New List(Of QuiqCharger.RawGeneralSystemEvent)
         Public ProgramEvents As New List(Of QuiqCharger.RawProgramEvent)
-        ''' <summary>Live readings; only the ChargerStatus.ActiveFields are used.</summary>
+        ''' <summary>Live readings; only the ChargerStatus.ActiveFieldGroups are used.</summary>
         Public Active As New ChargerStatus
 
         Friend Sub New()
@@ -200,6 +200,13 @@ Namespace TorvaNo.Communications
                 Slots(i).index = i
             Next
         End Sub
+
+        ''' <summary>
+        ''' The software version, valid only while the application runs.
+        ''' </summary>
+        Friend Function Version() As SoftwareVersion
+            Return SoftwareVersion.Parse(Software, SoftwareValid AndAlso Not Bootloader)
+        End Function
 
         Friend Function LastChargeEvent() As Integer
             Dim n As Integer = 0
@@ -265,7 +272,7 @@ Namespace TorvaNo.Communications
                                 st.ProgramEvents.Add(ev)
                             Case "ACTIVE"
                                 For Each pair As KeyValuePair(Of String, String) In pairs
-                                    If Array.FindIndex(ChargerStatus.ActiveFields, Function(f) String.Equals(f, pair.Key, StringComparison.OrdinalIgnoreCase)) < 0 Then
+                                    If Not Array.Exists(ChargerStatus.ActiveFieldGroups, Function(group) Array.Exists(group, Function(f) String.Equals(f, pair.Key, StringComparison.OrdinalIgnoreCase))) Then
                                         Throw New FormatException("not a live reading: " & pair.Key)
                                     End If
                                 Next
@@ -336,12 +343,7 @@ Namespace TorvaNo.Communications
             For Each ev As QuiqCharger.RawProgramEvent In ProgramEvents
                 lines.Add("PROGRAMEVENT " & RecordText.FormatFields(ev, True))
             Next
-            ' Live readings in three lines: state, electrical values, temperatures and amp-hours
-            Dim groups()() As String = { _
-                New String() {"bValidActiveCharge", "nEventID", "nAlgState", "nDurationSec", "nTerminationReason", "nChargeStatus", "nChgFltPattern", "nChgExceptions", "nStackSpaceRemaining"}, _
-                New String() {"dVoltageBattFiltered", "dVoltageTempCompBatt", "dCurrentSenseFiltered", "DCCurrent", "dVoltageRef", "dCurrentRef", "nPerCellFactor"}, _
-                New String() {"dInternalTempC", "dBatteryTempC", "nBatteryTempRaw", "dAmpHours", "dGeneralAH"}}
-            For Each group As String() In groups
+            For Each group As String() In ChargerStatus.ActiveFieldGroups
                 lines.Add("ACTIVE " & RecordText.FormatFields(Active, False, group))
             Next
             Return lines

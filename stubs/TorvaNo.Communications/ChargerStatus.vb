@@ -263,14 +263,15 @@ Namespace TorvaNo.Communications
         Public nTerminationReason As Integer
 
         ''' <summary>
-        ''' Names of the live-reading fields, as written on ACTIVE lines.
+        ''' Names of the live-reading fields, as written on ACTIVE lines: one line each for the
+        ''' state, the electrical values, and the temperatures and amp-hours.
         ''' </summary>
-        Friend Shared ReadOnly ActiveFields() As String = { _
-            "bValidActiveCharge", "nEventID", "nAlgState", "nDurationSec", "nTerminationReason", _
-            "nChargeStatus", "nChgFltPattern", "nChgExceptions", "nStackSpaceRemaining", _
-            "dVoltageBattFiltered", "dVoltageTempCompBatt", "dCurrentSenseFiltered", "DCCurrent", _
-            "dVoltageRef", "dCurrentRef", "nPerCellFactor", _
-            "dInternalTempC", "dBatteryTempC", "nBatteryTempRaw", "dAmpHours", "dGeneralAH"}
+        Friend Shared ReadOnly ActiveFieldGroups()() As String = { _
+            New String() {"bValidActiveCharge", "nEventID", "nAlgState", "nDurationSec", "nTerminationReason", _
+                          "nChargeStatus", "nChgFltPattern", "nChgExceptions", "nStackSpaceRemaining"}, _
+            New String() {"dVoltageBattFiltered", "dVoltageTempCompBatt", "dCurrentSenseFiltered", "DCCurrent", _
+                          "dVoltageRef", "dCurrentRef", "nPerCellFactor"}, _
+            New String() {"dInternalTempC", "dBatteryTempC", "nBatteryTempRaw", "dAmpHours", "dGeneralAH"}}
 
         ''' <summary>
         ''' The status text shown to the user.

@@ -323,20 +323,21 @@ Namespace TorvaNo.Communications
                 SyncLock ChargerDevice.SyncRoot
                     Dim st As ChargerState = Protocol.Reach(Slave)
                     If st Is Nothing Then Return New SoftwareVersion
-                    Return SoftwareVersion.Parse(st.Software, st.SoftwareValid AndAlso Not st.Bootloader)
+                    Return st.Version()
                 End SyncLock
             End Get
         End Property
 
         ''' <summary>
-        ''' Runs command on the charger's state when the charger's application answers, and saves
-        ''' the state when the command succeeded.
+        ''' Runs command on the charger's state when the charger's application (or, with
+        ''' bAllowBootloader, its bootloader) answers, and saves the state when the command
+        ''' succeeded.
         ''' </summary>
-        Private Function RunCommand(ByVal command As Func(Of ChargerState, ProgrammingResult)) As ProgrammingResult
+        Private Function RunCommand(ByVal command As Func(Of ChargerState, ProgrammingResult), Optional ByVal bAllowBootloader As Boolean = False) As ProgrammingResult
             SyncLock ChargerDevice.SyncRoot
                 Dim st As ChargerState = Protocol.Reach(Slave)
                 If st Is Nothing Then Return ProgrammingResult.NoChargerConnected
-                If st.Bootloader Then Return ProgrammingResult.InvalidCharger
+                If st.Bootloader AndAlso Not bAllowBootloader Then Return ProgrammingResult.InvalidCharger
                 Dim result As ProgrammingResult = command(st)
                 If result = ProgrammingResult.PassSuccess OrElse result = ProgrammingResult.Complete OrElse result = ProgrammingResult.Success Then
                     ChargerDevice.Save()
@@ -392,12 +393,7 @@ Namespace TorvaNo.Communications
         Public Overrides Function NewBattery(ByVal dt As DateTime, ByVal code As String) As ProgrammingResult
             Return RunCommand(Function(st)
                                   If code Is Nothing OrElse code.Length <> 6 OrElse code.Contains(" ") Then Return ProgrammingResult.Failed
-                                  Dim ev As New RawGeneralSystemEvent
-                                  ev.nEventNumber = st.LastSystemEvent() + 1
-                                  ev.nEventType = SystemEventType.NEW_BATT_DETECTED
-                                  ev.nDateStamp = TorvaNo.Utilities.DateStamp(dt)
-                                  ev.nTimeStamp = TorvaNo.Utilities.TimeStamp(dt)
-                                  ev.nLastChgEventNumber = st.LastChargeEvent()
+                                  Dim ev As RawGeneralSystemEvent = NewSystemEvent(st.LastSystemEvent() + 1, SystemEventType.NEW_BATT_DETECTED, dt, st.LastChargeEvent())
                                   ev.strBatteryCode = code
                                   st.PutSystemEvent(ev)
                                   Return ProgrammingResult.Complete
@@ -412,18 +408,27 @@ Namespace TorvaNo.Communications
         Public Function SetAlgSystemEvent(ByVal dt As DateTime, ByVal nLastSysEvent As Integer, ByVal nLastChgEvent As Integer, _
                                           ByVal algId As Integer, ByVal verHi As Integer, ByVal verLo As Integer) As ProgrammingResult
             Return RunCommand(Function(st)
-                                  Dim ev As New RawGeneralSystemEvent
-                                  ev.nEventNumber = Math.Max(nLastSysEvent, st.LastSystemEvent()) + 1
-                                  ev.nEventType = SystemEventType.ALGORITHM_SET
-                                  ev.nDateStamp = TorvaNo.Utilities.DateStamp(dt)
-                                  ev.nTimeStamp = TorvaNo.Utilities.TimeStamp(dt)
-                                  ev.nLastChgEventNumber = nLastChgEvent
+                                  Dim ev As RawGeneralSystemEvent = NewSystemEvent(Math.Max(nLastSysEvent, st.LastSystemEvent()) + 1, SystemEventType.ALGORITHM_SET, dt, nLastChgEvent)
                                   ev.nAlgID = algId
                                   ev.nAlgVerMajor = verHi
                                   ev.nAlgVerMinor = verLo
                                   st.PutSystemEvent(ev)
                                   Return ProgrammingResult.PassSuccess
                               End Function)
+        End Function
+
+        ''' <summary>
+        ''' A system event numbered nNumber of the given type, stamped dt, after charge event
+        ''' nLastChgEvent.
+        ''' </summary>
+        Private Shared Function NewSystemEvent(ByVal nNumber As Integer, ByVal nType As Integer, ByVal dt As DateTime, ByVal nLastChgEvent As Integer) As RawGeneralSystemEvent
+            Dim ev As New RawGeneralSystemEvent
+            ev.nEventNumber = nNumber
+            ev.nEventType = nType
+            ev.nDateStamp = TorvaNo.Utilities.DateStamp(dt)
+            ev.nTimeStamp = TorvaNo.Utilities.TimeStamp(dt)
+            ev.nLastChgEventNumber = nLastChgEvent
+            Return ev
         End Function
 
         ''' <summary>
@@ -499,7 +504,7 @@ Namespace TorvaNo.Communications
                 status.AlgorithmList = New AlgorithmSlotList
                 status.SerialNumber = st.Serial
                 status.nHardwareVersion = st.Hardware
-                status.Software = SoftwareVersion.Parse(st.Software, st.SoftwareValid AndAlso Not st.Bootloader)
+                status.Software = st.Version()
                 status.bValidActiveCharge = st.Active.bValidActiveCharge AndAlso status.Software.Major >= 3
                 If st.Serial <> m_strStatusSerial Then
                     m_strStatusSerial = st.Serial
@@ -572,22 +577,19 @@ Namespace TorvaNo.Communications
         ''' with SoftwareLow images needs the low-memory chip.
         ''' </summary>
         Friend Function ProgramSoftwareStep(ByVal file As EncFile, ByVal bFirst As Boolean, ByVal bLast As Boolean) As ProgrammingResult
-            SyncLock ChargerDevice.SyncRoot
-                Dim st As ChargerState = Protocol.Reach(Slave)
-                If st Is Nothing Then Return ProgrammingResult.NoChargerConnected
-                If file.SoftwareLow.Count > 0 AndAlso Not st.LowMemory Then Return ProgrammingResult.InvalidCharger
-                If bFirst Then
-                    st.Bootloader = True
-                    st.SoftwareValid = False
-                End If
-                If bLast Then
-                    st.Software = If(file.Software.Count > 0, file.Software(0), file.SoftwareLow(0)).version
-                    st.SoftwareValid = True
-                    st.Bootloader = False
-                End If
-                ChargerDevice.Save()
-                Return ProgrammingResult.Success
-            End SyncLock
+            Return RunCommand(Function(st)
+                                  If file.SoftwareLow.Count > 0 AndAlso Not st.LowMemory Then Return ProgrammingResult.InvalidCharger
+                                  If bFirst Then
+                                      st.Bootloader = True
+                                      st.SoftwareValid = False
+                                  End If
+                                  If bLast Then
+                                      st.Software = If(file.Software.Count > 0, file.Software(0), file.SoftwareLow(0)).version
+                                      st.SoftwareValid = True
+                                      st.Bootloader = False
+                                  End If
+                                  Return ProgrammingResult.Success
+                              End Function, True)
         End Function
 
         ''' <summary>

@@ -151,16 +151,20 @@ Namespace TorvaNo.Communications
                          If status.ChargerState = ChargerStatus.ChargerConnect.NoCharger Then Return ProgrammingResult.NoChargerConnected
                          If status.ChargerState = ChargerStatus.ChargerConnect.ChargerTethered Then Return ProgrammingResult.InvalidCharger
                          m_charger.BeginUpload(status)
-                         status.ChargerState = ChargerStatus.ChargerConnect.ChargerCommunicating
-                         report(0, status)
-                         Dim result As ProgrammingResult = ProgrammingResult.Success
-                         For nLog As Integer = 0 To 2
-                             If m_bCancel Then Exit For
-                             result = m_charger.ReadEventLog(nLog)
-                             If result <> ProgrammingResult.Success Then Exit For
-                             report((nLog + 1) * 100 \ 3, status)
-                         Next
-                         Return result
+                         Try
+                             status.ChargerState = ChargerStatus.ChargerConnect.ChargerCommunicating
+                             report(0, status)
+                             Dim result As ProgrammingResult = ProgrammingResult.Success
+                             For nLog As Integer = 0 To 2
+                                 If m_bCancel Then Exit For
+                                 result = m_charger.ReadEventLog(nLog)
+                                 If result <> ProgrammingResult.Success Then Exit For
+                                 report((nLog + 1) * 100 \ 3, status)
+                             Next
+                             Return result
+                         Finally
+                             m_charger.EndUpload()
+                         End Try
                      End Function)
         End Sub
 
@@ -184,37 +188,24 @@ Namespace TorvaNo.Communications
             StartJob(Function(report)
                          Dim status As ChargerStatus = m_charger.ReadStatus()
                          If status.ChargerState = ChargerStatus.ChargerConnect.NoCharger Then Return ProgrammingResult.NoChargerConnected
-                         Dim nTotal As Integer = 0
+                         Dim steps As New List(Of Func(Of ProgrammingResult))
                          For Each file As EncFile In list
                              Dim nImages As Integer = file.Software.Count + file.SoftwareLow.Count
                              If nImages + file.Algorithm.Count = 0 Then Return ProgrammingResult.Failed
-                             nTotal += If(nImages > 0, nImages, file.Algorithm.Count)
-                         Next
-                         If nTotal = 0 Then Return ProgrammingResult.Failed
-                         status.ChargerState = ChargerStatus.ChargerConnect.ChargerLoading
-                         report(0, status)
-                         Dim nDone As Integer = 0
-                         For Each file As EncFile In list
-                             Dim nImages As Integer = file.Software.Count + file.SoftwareLow.Count
                              If nImages > 0 Then
                                  For i As Integer = 0 To nImages - 1
-                                     If m_bCancel Then Return ProgrammingResult.Failed
-                                     Dim result As ProgrammingResult = m_charger.ProgramSoftwareStep(file, i = 0, i = nImages - 1)
-                                     If result <> ProgrammingResult.Success Then Return result
-                                     nDone += 1
-                                     report(nDone * 100 \ nTotal, status)
+                                     Dim bFirst As Boolean = (i = 0)
+                                     Dim bLast As Boolean = (i = nImages - 1)
+                                     steps.Add(Function() m_charger.ProgramSoftwareStep(file, bFirst, bLast))
                                  Next
                              Else
                                  For Each row As EncFile.AlgorithmRow In file.Algorithm
-                                     If m_bCancel Then Return ProgrammingResult.Failed
-                                     Dim result As ProgrammingResult = m_charger.ProgramAlgorithm(row)
-                                     If result <> ProgrammingResult.Success Then Return result
-                                     nDone += 1
-                                     report(nDone * 100 \ nTotal, status)
+                                     steps.Add(Function() m_charger.ProgramAlgorithm(row))
                                  Next
                              End If
                          Next
-                         Return ProgrammingResult.Success
+                         If steps.Count = 0 Then Return ProgrammingResult.Failed
+                         Return RunSteps(status, steps, report)
                      End Function)
         End Sub
 
@@ -226,17 +217,25 @@ Namespace TorvaNo.Communications
             StartJob(Function(report)
                          Dim status As ChargerStatus = m_charger.ReadStatus()
                          If status.ChargerState = ChargerStatus.ChargerConnect.NoCharger Then Return ProgrammingResult.NoChargerConnected
-                         status.ChargerState = ChargerStatus.ChargerConnect.ChargerLoading
-                         report(0, status)
-                         For i As Integer = 0 To list.Count - 1
-                             If m_bCancel Then Return ProgrammingResult.Failed
-                             Dim result As ProgrammingResult = m_charger.RemoveAlgorithm(list(i))
-                             If result <> ProgrammingResult.Success Then Return result
-                             report((i + 1) * 100 \ list.Count, status)
-                         Next
-                         Return ProgrammingResult.Success
+                         Return RunSteps(status, list.ConvertAll(Function(slot) New Func(Of ProgrammingResult)(Function() m_charger.RemoveAlgorithm(slot))), report)
                      End Function)
         End Sub
+
+        ''' <summary>
+        ''' Marks the charger ChargerLoading and runs the steps in order, reporting the share done
+        ''' after each; stops at the first step that does not succeed, or Failed when cancelled.
+        ''' </summary>
+        Private Function RunSteps(ByVal status As ChargerStatus, ByVal steps As List(Of Func(Of ProgrammingResult)), ByVal report As Action(Of Integer, ChargerStatus)) As ProgrammingResult
+            status.ChargerState = ChargerStatus.ChargerConnect.ChargerLoading
+            report(0, status)
+            For i As Integer = 0 To steps.Count - 1
+                If m_bCancel Then Return ProgrammingResult.Failed
+                Dim result As ProgrammingResult = steps(i)()
+                If result <> ProgrammingResult.Success Then Return result
+                report((i + 1) * 100 \ steps.Count, status)
+            Next
+            Return ProgrammingResult.Success
+        End Function
 
         ''' <summary>
         ''' Stops the running job after its current step, waiting for it at most timeout; a
@@ -275,8 +274,6 @@ Namespace TorvaNo.Communications
                                           Catch ex As Exception
                                               Trace.WriteLine("ProgrammerApp: " & ex.Message)
                                               result = ProgrammingResult.Failed
-                                          Finally
-                                              m_charger.EndUpload()
                                           End Try
                                           post(Sub(o) RaiseEvent ProgrammingCompleted(result))
                                       End SyncLock
