@@ -26,7 +26,7 @@ Friend Module ChargerWindow
                         body(dlg, driver, file)
                     Finally
                         If IO.File.Exists(file) Then serials.Add(Scalar(file, "SERIAL"))
-                        CType(GetPrivate(dlg, "m_db"), QuiQClubDataBase).ClearFromDB(serials)
+                        LocalDatabase(dlg).ClearFromDB(serials)
                         dlg.Close()
                         dlg.Dispose()
                     End Try
@@ -83,7 +83,7 @@ Friend Module ChargerWindow
     ''' line first).
     ''' </summary>
     Public Function Stored(ByVal dlg As MainDialog, ByVal serial As String, ByVal kind As QuiQClubDataBase.QuiQClubRecordType) As String()
-        Return CType(GetPrivate(dlg, "m_db"), QuiQClubDataBase).ReadSNEventRecords(serial, kind).Skip(1).ToArray()
+        Return LocalDatabase(dlg).ReadSNEventRecords(serial, kind).Skip(1).ToArray()
     End Function
 
     ''' <summary>

@@ -22,18 +22,23 @@ Friend Module DatabaseTestData
     Public ReadOnly UPLOAD_TIME As New DateTime(2022, 5, 6, 7, 8, 10)
 
     ''' <summary>
-    ''' A new database file in a folder of its own.
+    ''' The column names of the system event table, the header of its records.
     ''' </summary>
-    Public Function NewDatabase() As QuiQClubDataBase
-        Return New QuiQClubDataBase(Path.Combine(NewFolder("db"), "events.mdb"), New BackgroundWorker)
+    Public Const SYSTEM_HEADER As String = "ChargerSNSys,EventNumberSys,EventTypeSys,DownloadTime,TmStampSysDate,TmStampSysTime,ChgEventNumberSys,AlgID,AlgVersion,BattCode,AppVer"
+
+    ''' <summary>
+    ''' A new database file, by default in a folder of its own.
+    ''' </summary>
+    Public Function NewDatabase(Optional ByVal file As String = Nothing) As QuiQClubDataBase
+        Return New QuiQClubDataBase(If(file, Path.Combine(NewFolder("db"), "events.mdb")), New BackgroundWorker)
     End Function
 
     ''' <summary>
     ''' A new database holding DQCM07777 and DQCM05555, each with charge events 1 to 3 and system
     ''' event 1, uploaded at UPLOAD_TIME.
     ''' </summary>
-    Public Function NewSeededDatabase() As QuiQClubDataBase
-        Dim db As QuiQClubDataBase = NewDatabase()
+    Public Function NewSeededDatabase(Optional ByVal file As String = Nothing) As QuiQClubDataBase
+        Dim db As QuiQClubDataBase = NewDatabase(file)
         AddChargerEvents(db, "DQCM07777", 3)
         AddChargerEvents(db, "DQCM05555", 3)
         Return db
@@ -105,19 +110,6 @@ Friend Module DatabaseTestData
         Return chgr
     End Function
 
-    ''' <summary>
-    ''' Runs the action with the charger stand-in's file set to state and puts TELNERIO_CHARGER back.
-    ''' </summary>
-    Public Sub WithCharger(ByVal state As String, ByVal action As Action)
-        Dim before As String = Environment.GetEnvironmentVariable("TELNERIO_CHARGER")
-        UseCharger(state)
-        Try
-            action()
-        Finally
-            Environment.SetEnvironmentVariable("TELNERIO_CHARGER", before)
-        End Try
-    End Sub
-
 End Module
 
 ''' <summary>
@@ -180,9 +172,7 @@ Public Class DatabaseJobsTests
             Sub()
                 Using driver As New DialogDriver
                     Dim sourcePath As String = Path.Combine(NewFolder("db"), "seeded.mdb")
-                    Dim source As New QuiQClubDataBase(sourcePath, New BackgroundWorker)
-                    AddChargerEvents(source, "DQCM07777", 3)
-                    AddChargerEvents(source, "DQCM05555", 3)
+                    Dim source As QuiQClubDataBase = NewSeededDatabase(sourcePath)
                     Dim sourceFile As String = Path.Combine(NewFolder("db"), "source.mdb")
                     Dim other As New QuiQClubDataBase(sourceFile, New BackgroundWorker)
                     AddChargerEvents(other, "DQCM08888", 2)
@@ -274,7 +264,7 @@ Public Class DatabaseJobsTests
                     Dim charge As String() = File.ReadAllLines(Path.ChangeExtension(csv, Nothing) & "-Charge.csv")
                     Dim system As String() = File.ReadAllLines(Path.ChangeExtension(csv, Nothing) & "-System.csv")
                     Assert.StartsWith("ChargerSN,EventNumber,EventType,DownloadTime,", charge(0))
-                    Assert.Equal("ChargerSNSys,EventNumberSys,EventTypeSys,DownloadTime,TmStampSysDate,TmStampSysTime,ChgEventNumberSys,AlgID,AlgVersion,BattCode,AppVer", system(0))
+                    Assert.Equal(SYSTEM_HEADER, system(0))
                     Assert.Equal(7, charge.Length)
                     Assert.Equal("DQCM05555,1,65,2022-05-06 07.08.10,11430,14597,0,12,772,BAT1,3.0.0.0", system(1))
 
@@ -296,56 +286,54 @@ Public Class DatabaseJobsTests
     ''' </summary>
     <Fact>
     Public Sub EventGridsShowPageCountsHighlightTheConnectedChargerAndSort()
-        WithCharger(CHARGER_WITH_EVENTS,
+        UseCharger(CHARGER_WITH_EVENTS)
+        RunOnUiThread(
             Sub()
-                RunOnUiThread(
-                    Sub()
-                        Dim db As QuiQClubDataBase = NewSeededDatabase()
-                        Dim chgr As AbstractCharger = ReceiveChargerEvents(db)
-                        Using form As New Form
-                            Dim chargeGrid As New QCChargeGridView With {.fromField = New TextBox, .toField = New TextBox, .numlabel = New Label}
-                            Dim systemGrid As New QCSystemGridView With {.fromField = New TextBox, .toField = New TextBox, .numlabel = New Label}
-                            Dim allGrid As New QCGridAllView
-                            Dim progGrid As New QProgGridView
-                            form.Controls.AddRange(New Control() {chargeGrid, systemGrid, allGrid, progGrid})
-                            form.Show()
-                            chargeGrid.Init(db, chgr)
-                            systemGrid.Init(db, chgr)
-                            allGrid.Init(db, chgr)
-                            progGrid.Init(db, chgr)
+                Dim db As QuiQClubDataBase = NewSeededDatabase()
+                Dim chgr As AbstractCharger = ReceiveChargerEvents(db)
+                Using form As New Form
+                    Dim chargeGrid As New QCChargeGridView With {.fromField = New TextBox, .toField = New TextBox, .numlabel = New Label}
+                    Dim systemGrid As New QCSystemGridView With {.fromField = New TextBox, .toField = New TextBox, .numlabel = New Label}
+                    Dim allGrid As New QCGridAllView
+                    Dim progGrid As New QProgGridView
+                    form.Controls.AddRange(New Control() {chargeGrid, systemGrid, allGrid, progGrid})
+                    form.Show()
+                    chargeGrid.Init(db, chgr)
+                    systemGrid.Init(db, chgr)
+                    allGrid.Init(db, chgr)
+                    progGrid.Init(db, chgr)
 
-                            Assert.Equal("of      8   Charge Events", chargeGrid.numlabel.Text)
-                            Assert.Equal("of      3   System Events", systemGrid.numlabel.Text)
-                            Assert.Equal(11, allGrid.Rows.Count)
-                            Assert.Equal(1, progGrid.Rows.Count)
-                            For Each grid As DataGridView In New DataGridView() {chargeGrid, systemGrid, allGrid}
-                                For Each row As DataGridViewRow In grid.Rows
-                                    Dim expected As Color = If(CStr(row.Cells(0).Value) = "DQCM01234", Color.White, Color.Black)
-                                    Assert.Equal(expected, row.Cells(0).Style.ForeColor)
-                                Next
-                            Next
-                            Dim marked As String() = chargeGrid.Rows.Cast(Of DataGridViewRow)().
-                                Where(Function(r) r.Cells(QCChargeGridView.EnChargeEventHeaderName.HDCOL_TOT_AH).Style.BackColor = Color.DarkOrange).
-                                Select(Function(r) CStr(r.Cells(0).Value) & "#" & CStr(r.Cells(1).Value)).OrderBy(Function(s) s).ToArray()
-                            Assert.Equal({"DQCM01234#2", "DQCM05555#3", "DQCM07777#3"}, marked)
+                    Assert.Equal("of      8   Charge Events", chargeGrid.numlabel.Text)
+                    Assert.Equal("of      3   System Events", systemGrid.numlabel.Text)
+                    Assert.Equal(11, allGrid.Rows.Count)
+                    Assert.Equal(1, progGrid.Rows.Count)
+                    For Each grid As DataGridView In New DataGridView() {chargeGrid, systemGrid, allGrid}
+                        For Each row As DataGridViewRow In grid.Rows
+                            Dim expected As Color = If(CStr(row.Cells(0).Value) = "DQCM01234", Color.White, Color.Black)
+                            Assert.Equal(expected, row.Cells(0).Style.ForeColor)
+                        Next
+                    Next
+                    Dim marked As String() = chargeGrid.Rows.Cast(Of DataGridViewRow)().
+                        Where(Function(r) r.Cells(QCChargeGridView.EnChargeEventHeaderName.HDCOL_TOT_AH).Style.BackColor = Color.DarkOrange).
+                        Select(Function(r) CStr(r.Cells(0).Value) & "#" & CStr(r.Cells(1).Value)).OrderBy(Function(s) s).ToArray()
+                    Assert.Equal({"DQCM01234#2", "DQCM05555#3", "DQCM07777#3"}, marked)
 
-                            Dim clickEventNumber As New DataGridViewCellMouseEventArgs(QCChargeGridView.EnChargeEventHeaderName.HDCOL_EVENT_NUM, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                            Dim eventNumbers As Func(Of Integer()) = Function() chargeGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells(1).Value)).ToArray()
-                            CallPrivate(chargeGrid, "OnColumnHeaderMouseClick", clickEventNumber)
-                            Assert.Equal({3, 3, 2, 2, 2, 1, 1, 1}, eventNumbers())
-                            CallPrivate(chargeGrid, "OnColumnHeaderMouseClick", clickEventNumber)
-                            Assert.Equal({1, 1, 1, 2, 2, 2, 3, 3}, eventNumbers())
+                    Dim clickEventNumber As New DataGridViewCellMouseEventArgs(QCChargeGridView.EnChargeEventHeaderName.HDCOL_EVENT_NUM, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    Dim eventNumbers As Func(Of Integer()) = Function() chargeGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells(1).Value)).ToArray()
+                    CallPrivate(chargeGrid, "OnColumnHeaderMouseClick", clickEventNumber)
+                    Assert.Equal({3, 3, 2, 2, 2, 1, 1, 1}, eventNumbers())
+                    CallPrivate(chargeGrid, "OnColumnHeaderMouseClick", clickEventNumber)
+                    Assert.Equal({1, 1, 1, 2, 2, 2, 3, 3}, eventNumbers())
 
-                            Dim clickUploadTime As New DataGridViewCellMouseEventArgs(QCGridAllView.EnAllEventHeaderName.HDSYS_TIMEDOWNLOAD, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                            Assert.Equal("DQCM07777", CStr(allGrid.Rows(0).Cells(0).Value))
-                            CallPrivate(allGrid, "GridAllView_ColumnHeaderMouseClick", allGrid, clickUploadTime)
-                            CallPrivate(allGrid, "GridAllView_ColumnHeaderMouseClick", allGrid, clickUploadTime)
-                            Assert.Equal("DQCM01234", CStr(allGrid.Rows(0).Cells(0).Value))
-                            For Each row As DataGridViewRow In allGrid.Rows
-                                Assert.Equal(If(CStr(row.Cells(0).Value) = "DQCM01234", Color.White, Color.Black), row.Cells(0).Style.ForeColor)
-                            Next
-                        End Using
-                    End Sub)
+                    Dim clickUploadTime As New DataGridViewCellMouseEventArgs(QCGridAllView.EnAllEventHeaderName.HDSYS_TIMEDOWNLOAD, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    Assert.Equal("DQCM07777", CStr(allGrid.Rows(0).Cells(0).Value))
+                    CallPrivate(allGrid, "GridAllView_ColumnHeaderMouseClick", allGrid, clickUploadTime)
+                    CallPrivate(allGrid, "GridAllView_ColumnHeaderMouseClick", allGrid, clickUploadTime)
+                    Assert.Equal("DQCM01234", CStr(allGrid.Rows(0).Cells(0).Value))
+                    For Each row As DataGridViewRow In allGrid.Rows
+                        Assert.Equal(If(CStr(row.Cells(0).Value) = "DQCM01234", Color.White, Color.Black), row.Cells(0).Style.ForeColor)
+                    Next
+                End Using
             End Sub)
     End Sub
 

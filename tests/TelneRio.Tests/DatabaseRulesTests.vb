@@ -9,8 +9,6 @@ Imports System.Threading
 ''' </summary>
 Public Class DatabaseRulesTests
 
-    Private Const SYSTEM_HEADER As String = "ChargerSNSys,EventNumberSys,EventTypeSys,DownloadTime,TmStampSysDate,TmStampSysTime,ChgEventNumberSys,AlgID,AlgVersion,BattCode,AppVer"
-
     Public Sub New()
         Prepare()
     End Sub

@@ -30,12 +30,11 @@ Public Class LiveDisplayTests
 
     ''' <summary>
     ''' Shows MainDialog in Developer mode, as LoginFormPW leaves it after a valid login, on the
-    ''' charger state given, runs the body on its UI thread and closes it; then puts the mode and
-    ''' the charger back and deletes the binary logs the run wrote.
+    ''' charger state given, runs the body on its UI thread and closes it; then puts the mode back
+    ''' and deletes the binary logs the run wrote.
     ''' </summary>
     Private Sub WithMainDialog(ByVal state As String, ByVal body As Action(Of MainDialog))
         Dim mode As PassEncryption.StartupMode = PassEncryption.OperatorType
-        Dim charger As String = Environment.GetEnvironmentVariable("TELNERIO_CHARGER")
         PassEncryption.OperatorType = PassEncryption.StartupMode.Developer
         Try
             UseCharger(state)
@@ -50,7 +49,6 @@ Public Class LiveDisplayTests
                 End Sub)
         Finally
             PassEncryption.OperatorType = mode
-            Environment.SetEnvironmentVariable("TELNERIO_CHARGER", charger)
             DeleteLogs(SN)
         End Try
     End Sub
@@ -107,7 +105,7 @@ Public Class LiveDisplayTests
         WithMainDialog(ACTIVE_CHARGE,
             Sub(dlg)
                 dlg.tabContain.SelectedTab = dlg.tpActiveCharge
-                Dim db As QuiQClubDataBase = CType(GetPrivate(dlg, "m_db"), QuiQClubDataBase)
+                Dim db As QuiQClubDataBase = LocalDatabase(dlg)
                 Dim ce As New QuiQClubDataBase.ChargeEventStruct
                 db.ConvertToChargeStruct(New QuiqCharger.RawChargeEvent With {.nEventNumber = 2, .nTotAmpHours = 342}, ce, DateTime.Now, SN, "3.0")
                 db.AddChargeEvent(ce)

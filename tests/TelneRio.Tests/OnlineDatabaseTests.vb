@@ -41,7 +41,6 @@ Public Class OnlineDatabaseTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         DeltaQDBApp.MySQLConnectionString = m_savedConnection
-        Environment.SetEnvironmentVariable("TELNERIO_CHARGER", Nothing)
         ClearLocalDatabase()
         Using cn As New MySqlConnection(ADMIN_CONNECTION)
             cn.Open()
@@ -222,10 +221,6 @@ Public Class OnlineDatabaseTests
 
     Private Shared Function GridShows(ByVal grid As DataGridView, ByVal sn As String) As Boolean
         Return grid.Rows.Cast(Of DataGridViewRow)().Any(Function(r) CStr(r.Cells(0).Value) = sn)
-    End Function
-
-    Private Shared Function LocalDatabase(ByVal dlg As MainDialog) As QuiQClubDataBase
-        Return CType(GetPrivate(dlg, "m_db"), QuiQClubDataBase)
     End Function
 
     Private Shared Sub ClearLocalDatabase()

@@ -20,7 +20,7 @@ Public Class StartTests
                         Function(dlg)
                             If dlg.lstCharger.Items.Count = 0 Then Return False
                             status = dlg.txtStatus.Text
-                            algorithms = dlg.lstCharger.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray()
+                            algorithms = Items(dlg.lstCharger)
                             dlg.Close()
                             Return True
                         End Function)

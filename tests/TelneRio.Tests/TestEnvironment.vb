@@ -16,11 +16,13 @@ Public Module TestEnvironment
     Private s_prepared As Boolean
 
     ''' <summary>
-    ''' Once a run: Mono's registry goes to a folder of the tests' own, the language files go where
-    ''' the program looks for them (Application.StartupPath is the test host's folder here), the
-    ''' local database starts empty and the language table is loaded.
+    ''' Every test starts with no charger file. Once a run: Mono's registry goes to a folder of the
+    ''' tests' own, the language files go where the program looks for them
+    ''' (Application.StartupPath is the test host's folder here), the local database starts empty
+    ''' and the language table is loaded.
     ''' </summary>
     Public Sub Prepare()
+        Environment.SetEnvironmentVariable("TELNERIO_CHARGER", Nothing)
         If s_prepared Then Return
         s_prepared = True
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", NewFolder("registry"))
@@ -31,7 +33,6 @@ Public Module TestEnvironment
             End If
         Next
         File.Delete(QuiQClubDataBase.GetFileName())
-        Environment.SetEnvironmentVariable("TELNERIO_CHARGER", Nothing)
         Call New LangString().Init()
     End Sub
 
@@ -149,6 +150,13 @@ Public Module TestEnvironment
             Thread.Sleep(20)
         Loop While DateTime.Now < until
         Return False
+    End Function
+
+    ''' <summary>
+    ''' The main window's local database.
+    ''' </summary>
+    Public Function LocalDatabase(ByVal dlg As MainDialog) As QuiQClubDataBase
+        Return CType(GetPrivate(dlg, "m_db"), QuiQClubDataBase)
     End Function
 
     ''' <summary>
