@@ -240,7 +240,7 @@ Public Class LicenceAndSettingsTests
         Dim expired As New PassEncryption.PassCryptRecord With {.timeStart = Date.UtcNow.AddDays(-31), .nLicenseDays = 30}
         Assert.False(pen.GetTimeRemaining(expired, days, hours, minutes, seconds))
         Assert.False(pen.GetTimeRemaining(New PassEncryption.PassCryptRecord, days, hours, minutes, seconds))
-        Dim live As New PassEncryption.PassCryptRecord With {.timeStart = Date.UtcNow.AddDays(-1), .nLicenseDays = 30}
+        Dim live As New PassEncryption.PassCryptRecord With {.timeStart = Date.UtcNow.AddDays(-1).AddHours(-1), .nLicenseDays = 30}
         Assert.True(pen.GetTimeRemaining(live, days, hours, minutes, seconds))
         Assert.Equal(28, days)
     End Sub

@@ -73,18 +73,21 @@ Public Class LiveDisplayTests
 
     ''' <summary>
     ''' True when the image shown is the bitmap given, in every opaque pixel of the bitmap (once
-    ''' drawn, a bitmap's transparent pixels may read back otherwise).
+    ''' drawn, a bitmap's transparent pixels may read back otherwise). The bitmap given is a new
+    ''' copy of a resource, and is disposed here rather than left to the finalizer thread.
     ''' </summary>
     Private Shared Function Shows(ByVal shown As Image, ByVal expected As Bitmap) As Boolean
-        Dim bmp As Bitmap = TryCast(shown, Bitmap)
-        If bmp Is Nothing OrElse bmp.Size <> expected.Size Then Return False
-        For x As Integer = 0 To bmp.Width - 1
-            For y As Integer = 0 To bmp.Height - 1
-                Dim pixel As Color = expected.GetPixel(x, y)
-                If pixel.A = 255 AndAlso bmp.GetPixel(x, y) <> pixel Then Return False
+        Using expected
+            Dim bmp As Bitmap = TryCast(shown, Bitmap)
+            If bmp Is Nothing OrElse bmp.Size <> expected.Size Then Return False
+            For x As Integer = 0 To bmp.Width - 1
+                For y As Integer = 0 To bmp.Height - 1
+                    Dim pixel As Color = expected.GetPixel(x, y)
+                    If pixel.A = 255 AndAlso bmp.GetPixel(x, y) <> pixel Then Return False
+                Next
             Next
-        Next
-        Return True
+            Return True
+        End Using
     End Function
 
     Private Shared Function Shows(ByVal cell As LED, ByVal expected As Bitmap) As Boolean

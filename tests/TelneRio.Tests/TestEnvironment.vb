@@ -126,6 +126,11 @@ Public Module TestEnvironment
                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                         f.Close()
                     Next
+                    ' What the test left behind is finalized now, while this thread draws nothing,
+                    ' not during the next test: CI's test host once aborted on a corrupt heap in
+                    ' Mono's finalizer thread while the tests drew.
+                    GC.Collect()
+                    GC.WaitForPendingFinalizers()
                     done.Set()
                 End Try
             End Sub))
