@@ -21,7 +21,14 @@ Public Class LED
         MyBase.OnPaint(e)
     End Sub
 
+    ''' <summary>
+    ''' Each glyph is a new copy of a resource: the one it replaces is disposed here rather than
+    ''' left to the finalizer thread.
+    ''' </summary>
     Private Sub SetGlyph(ByVal glyph As Bitmap)
+        If Not IsNothing(m_glyph) Then
+            m_glyph.Dispose()
+        End If
         m_glyph = glyph
         Invalidate()
     End Sub
