@@ -93,6 +93,7 @@ Public Module TestEnvironment
             Dim thread As New Thread(
                 Sub()
                     Try
+                        OpenX11Driver()
                         Dim control As New Control()
                         control.Handle.ToString()
                         s_uiControl = control
@@ -141,6 +142,25 @@ Public Module TestEnvironment
         If failure IsNot Nothing Then
             Throw New Exception("On the UI thread: " & failure.Message, failure)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Makes Mono's X11 driver before the first control does, with up to ten tries. Made by the
+    ''' first control, now and then it could not open a display that answered (a second
+    ''' XOpenDisplay at once succeeded), and the failure then stayed in Windows Forms' XplatUI type
+    ''' initializer for the whole run.
+    ''' </summary>
+    Private Sub OpenX11Driver()
+        Dim x11 As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        If x11 Is Nothing Then Return
+        For attempt As Integer = 1 To 10
+            Try
+                x11.GetMethod("GetInstance", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Nothing, Nothing)
+                Return
+            Catch ex As TargetInvocationException When attempt < 10
+                Thread.Sleep(200)
+            End Try
+        Next
     End Sub
 
     ''' <summary>
