@@ -1402,8 +1402,8 @@ Partial Public Class MainDialog
         Me.SystemEventRecordRangePanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 10.0!))
         Me.SystemEventRecordRangePanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 30.0!))
         Me.SystemEventRecordRangePanel.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 30.0!))
-        Me.SystemEventRecordRangePanel.Controls.Add(Me.systemEventToField, 0, 0)
-        Me.SystemEventRecordRangePanel.Controls.Add(Me.Label2, 0, 0)
+        Me.SystemEventRecordRangePanel.Controls.Add(Me.systemEventToField, 2, 0)
+        Me.SystemEventRecordRangePanel.Controls.Add(Me.Label2, 1, 0)
         Me.SystemEventRecordRangePanel.Controls.Add(Me.systemEventFromField, 0, 0)
         Me.SystemEventRecordRangePanel.Controls.Add(Me.lbSystemEventNum, 3, 0)
         Me.SystemEventRecordRangePanel.Dock = System.Windows.Forms.DockStyle.Fill
