@@ -196,7 +196,7 @@ Public Class DriverInstall
             ' installer is not started.
             TimeOutMs = CInt(Me.Context.Parameters("TIMEOUTMS"))
             strArguments = Me.Context.Parameters("ARGUMENTS")
-            StartDPInst(strDriverName, Nothing, TimeOutMs)
+            StartDPInst(strDriverName, strArguments, TimeOutMs)
         Catch ex As Exception
             ' The error is shown and not rethrown, so Install completes and setup is not rolled
             ' back. If the failure happens before MESSAGE is read, the text and title are empty.
@@ -210,15 +210,19 @@ Public Class DriverInstall
         Dim mStartup As New STARTUPINFO
         Dim rStatus As Integer
 
-        ' Because lpApplicationName is Nothing, Windows parses strFullPath as a command line and
-        ' takes its first whitespace-delimited token as the program to start.
-        bResult = CreateProcess(Nothing, strFullPath, IntPtr.Zero, IntPtr.Zero, False, 0, IntPtr.Zero, Nothing, mStartup, mProcessInfo)
-        If Not IsNothing(mProcessInfo.hProcess) Then
-            ' -1 is INFINITE, so setup blocks here until the driver installer exits.
-            rStatus = WaitForSingleObject(mProcessInfo.hProcess, -1)
+        ' The program is named by lpApplicationName, so a path with spaces starts as a whole. The
+        ' command line repeats it quoted, as its first argument, followed by cmdLine.
+        bResult = CreateProcess(strFullPath, """" + strFullPath + """ " + cmdLine, IntPtr.Zero, IntPtr.Zero, False, 0, IntPtr.Zero, Nothing, mStartup, mProcessInfo)
+        If Not bResult Then
+            ' Reported by RunShell's Catch with the system's error text.
+            Throw New Win32Exception()
+        Else
+            ' Setup waits at most timeoutMs for the driver installer to exit.
+            rStatus = WaitForSingleObject(mProcessInfo.hProcess, timeoutMs)
 
             ' 0 is WAIT_OBJECT_0, meaning the process handle was signalled because the process
-            ' ended. Any other status, such as WAIT_FAILED (-1), is reported in a message box.
+            ' ended. Any other status, such as WAIT_TIMEOUT (258) or WAIT_FAILED (-1), is reported
+            ' in a message box.
             If rStatus = 0 Then
                 Trace.WriteLine("Process finished.")
             Else
