@@ -46,9 +46,9 @@ Public Class BatteryCodeDlg
         Dim bIsValid As Boolean = False
         Dim strError As String = ""
 
-        ' Only the length is checked. The edit handler has already trimmed and uppercased the
-        ' text.
-        If (Me.edtBattCode.TextLength <> 6) Then
+        ' The length and inner spaces are checked. The edit handler has already trimmed and
+        ' uppercased the text.
+        If (Me.edtBattCode.TextLength <> 6) OrElse Me.edtBattCode.Text.Contains(" ") Then
             strError = "Please enter 6-characters (no spaces) for the battery code."
         Else
             bIsValid = True

@@ -155,6 +155,8 @@ Public Class BinaryLogging
     ''' <remarks></remarks>
     Public Function StartLogging(ByVal strSN As String, ByVal nEventNum As Integer, dPerCellFactor As Double) As Boolean
         Dim bRetVal As Boolean
+        ' A file still open from an earlier lap is closed first.
+        EndLogging()
 
         ' All nTimeOffset values in AddReading are measured from this moment.
         m_startTime = DateTime.Now
@@ -188,12 +190,12 @@ Public Class BinaryLogging
         Try
             Dim saveFile As FileStream = File.Open(filePath, FileMode.CreateNew)
             outWriter = New BinaryWriter(saveFile)
-
+            bRetVal = True
         Catch ex As Exception
             Trace.WriteLine(ex.Message)
         End Try
 
-        WriteFileHeader(outWriter, nEventNum, dPerCellFactor)
+        If bRetVal Then WriteFileHeader(outWriter, nEventNum, dPerCellFactor)
         Return bRetVal
     End Function
 
@@ -426,7 +428,10 @@ Public Class BinaryLogging
         Try
             ' Truncate needs the file to exist and empties it before anything is rewritten.
             writer = New BinaryWriter(New FileStream(strFullPath, FileMode.Truncate))
+            ' A good header is written back with the serial, event and cell factor read from it.
             If failure <> ReadFileState.FileHeaderFailed Then
+                serialNumber = binHdr.serialNumber
+                WriteFileHeader(writer, binHdr.nEventNum, binHdr.dPerCellFactor)
             End If
             ' Only DataBlockBad writes the entries back.
             If failure = ReadFileState.DataBlockBad Then
@@ -574,6 +579,7 @@ Public Class BinaryLogging
         ' disposedValue makes repeated Dispose calls do nothing.
         If Not Me.disposedValue Then
             If disposing Then
+                EndLogging()
                 FreeUnmanagedResources()
             End If
 

@@ -278,6 +278,7 @@ Public Class DataBase
                 rowIndex += 1
             Loop While reader.Read
         End If
+        If reader IsNot Nothing Then reader.Close()
 
         Return strReturnData
 

@@ -270,12 +270,12 @@ Public Class DataGridComparer
 
             bEmptyCol1 = False
 
-            ' A cell holding BLANK_INDICATOR or only whitespace counts as empty. Only the integer
-            ' and double branches use this flag.
-            If strColVal1 = BLANK_INDICATOR OrElse (strColVal1.Trim() = "") Then bEmptyCol1 = True
+            ' A cell holding BLANK_INDICATOR, only whitespace or no value counts as empty. Only the
+            ' integer and double branches use this flag.
+            If strColVal1 = BLANK_INDICATOR OrElse (Trim(strColVal1) = "") Then bEmptyCol1 = True
             bEmptyCol2 = False
 
-            If strColVal2 = BLANK_INDICATOR OrElse (strColVal2.Trim() = "") Then bEmptyCol2 = True
+            If strColVal2 = BLANK_INDICATOR OrElse (Trim(strColVal2) = "") Then bEmptyCol2 = True
 
             If colSortType = SortType.SortTimeStamps Then
 

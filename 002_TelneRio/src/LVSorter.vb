@@ -297,10 +297,10 @@ Public Class LVSorter
 
         'First, split the string using "-" to find the algorithm (if there)
         Dim strInfo() As String = Split(strAlg, "-")
-        ' A string without "-", such as a bare "V2.26", maps to 0, so all such entries sort
-        ' together.
+        ' A string without "-", such as a bare "V2.26", is a version alone: its algorithm part
+        ' counts as 0.
         If (strInfo.GetUpperBound(0) < 1) Then
-            Return 0
+            strInfo = New String() {"0", strAlg}
         End If
 
         'strInfo(0) should be the alg number

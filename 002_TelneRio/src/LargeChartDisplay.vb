@@ -276,8 +276,8 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
         Next
 
         ' the y-axis labels show both the voltage and the current scale
-        Dim yAxisInterval As Integer = CInt(yVoltageLength / 10.0)
-        Dim currInterval As Integer = CInt(yCurrentLength / 10.0)
+        Dim yAxisInterval As Double = yVoltageLength / 10.0
+        Dim currInterval As Double = yCurrentLength / 10.0
 
         ' The loop is inclusive, giving 11 labels from 0 to FIXED_MAX_Y.
         For i As Integer = 0 To FIXED_MAX_Y

@@ -309,24 +309,29 @@ Partial Public Class MainDialog
                         ' between "-v" and the first "_", and VerLo is the text after that "_".
                         ' For example, a name reading "17-v2_5" from its sixth character gives ID
                         ' 17, VerHi 2, VerLo 5.
-                        nAlgId = CInt(sAlgName.Substring(5, sAlgName.IndexOf("-v") - 5))
-                        ' A name without "-v" makes the Substring above throw. A name without "_"
-                        ' after it makes sAlgVer(1) throw, and non-numeric parts make the
-                        ' conversions throw.
-                        Dim sParseAlg As String = Microsoft.VisualBasic.Right(sAlgName, sAlgName.Length - sAlgName.IndexOf("-v"))
-                        Dim sAlgVer() As String = Split(sParseAlg, "_")
-                        Dim Version As String = Microsoft.VisualBasic.Right(sAlgVer(0), sAlgVer(0).Length - 2)
-                        nVerHi = Convert.ToInt32(Version)
-                        nVerLo = Convert.ToInt32(sAlgVer(1))
+                        Try
+                            nAlgId = CInt(sAlgName.Substring(5, sAlgName.IndexOf("-v") - 5))
+                            ' A name without "-v" makes the Substring above throw. A name without "_"
+                            ' after it makes sAlgVer(1) throw, and non-numeric parts make the
+                            ' conversions throw.
+                            Dim sParseAlg As String = Microsoft.VisualBasic.Right(sAlgName, sAlgName.Length - sAlgName.IndexOf("-v"))
+                            Dim sAlgVer() As String = Split(sParseAlg, "_")
+                            Dim Version As String = Microsoft.VisualBasic.Right(sAlgVer(0), sAlgVer(0).Length - 2)
+                            nVerHi = Convert.ToInt32(Version)
+                            nVerLo = Convert.ToInt32(sAlgVer(1))
 
-                        Dim Time As Date = Date.Now
-                        ' The event counters come from the last status report, not from a fresh
-                        ' read.
-                        progResult = CType(charger, QuiqCharger).SetAlgSystemEvent(Time, lastStatus.nLastSystemEvent, lastStatus.nLastChargeEvent, _
-                            nAlgId, nVerHi, nVerLo)
-                        If progResult <> ProgrammingResult.PassSuccess Then
+                            Dim Time As Date = Date.Now
+                            ' The event counters come from the last status report, not from a fresh
+                            ' read.
+                            progResult = CType(charger, QuiqCharger).SetAlgSystemEvent(Time, lastStatus.nLastSystemEvent, lastStatus.nLastChargeEvent, _
+                                nAlgId, nVerHi, nVerLo)
+                            If progResult <> ProgrammingResult.PassSuccess Then
+                                MsgBox("Error writing system event for algorithm setting.", MsgBoxStyle.Exclamation)
+                            End If
+                        Catch ex As Exception
+                            ' A file name without the ID and version pattern gives nothing to write.
                             MsgBox("Error writing system event for algorithm setting.", MsgBoxStyle.Exclamation)
-                        End If
+                        End Try
                     End If
                 Else
                     MsgBox("Error setting newly uploaded default algorithm selection.", MsgBoxStyle.Exclamation)
@@ -397,9 +402,9 @@ Partial Public Class MainDialog
     Private Sub SetEnChargeEventDatabaseTap(ByVal connectStatus As ChargerStatus.ChargerConnect)
         If connectStatus = ChargerStatus.ChargerConnect.ChargerConnected Then
             ' And evaluates both sides, so IsLowMemoryValid is always queried. User mode gets the
-            ' summary only when the major version is exactly 3, whereas non-User modes always see
+            ' summary only when the major version is 3 or higher, whereas non-User modes always see
             ' the grids.
-            If (CType(charger.Protocol, TorvaNo.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) And charger.Software.Major = 3) _
+            If (CType(charger.Protocol, TorvaNo.Communications.ModbusProtocol).IsLowMemoryValid(charger.Slave) And charger.Software.Major >= 3) _
                 OrElse OperatorType <> StartupMode.User Then
                 If OperatorType <> StartupMode.User Then
                     gridChargeView.Visible = True

@@ -205,6 +205,7 @@ Partial Public Class MainDialog
     Private Sub picTorvaNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picTorvaNo.Click
         Dim dlg As New AboutDlg
         dlg.ShowDialog()
+        dlg.Dispose()
     End Sub
 
     Private Sub frmProgram_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
@@ -394,10 +395,13 @@ Partial Public Class MainDialog
                 If lstSoftware.SelectedItem IsNot Nothing Then
                     ' Read the file that we need to program, and init our update arrays
                     Dim file As New EncFile
-                    file.ReadENC(algPath + "\" + CStr(lstSoftware.SelectedItem))
-
-                    statusApp.StopWork()
-                    programmerApp.ProgramEncFileAsync(file)
+                    If file.ReadENC(algPath + "\" + CStr(lstSoftware.SelectedItem)) Then
+                        statusApp.StopWork()
+                        programmerApp.ProgramEncFileAsync(file)
+                    Else
+                        Me.Cursor = Cursors.Default
+                        MsgBox("Could not read " + CStr(lstSoftware.SelectedItem) + ".", MsgBoxStyle.Exclamation)
+                    End If
                 ElseIf lstAlgorithm.SelectedItem IsNot Nothing Then
                     ' have to make sure that the software is valid
                     ' otherwise nothing will save correctly.
@@ -445,8 +449,8 @@ Partial Public Class MainDialog
                                         If file.ReadENC(algPath + "\" + strAlgUploadDef) Then
                                             Dim algRow As EncFile.AlgorithmRow = file.Algorithm.Item(0)
                                             nSetDefAlgIdAsync = algRow.algId
+                                            DoSetDefaultAlg = True
                                         End If
-                                        DoSetDefaultAlg = True
                                     End If
                                 Else
                                     bContinue = True
@@ -675,6 +679,7 @@ Partial Public Class MainDialog
                 Me.Cursor = Cursors.Default
             Catch ex As Exception
                 Trace.WriteLine(ex.Message)
+                MsgBox("Error setting algorithm selection.  Please try again.", MsgBoxStyle.Exclamation)
             Finally
                 Me.Cursor = Cursors.Default
             End Try

@@ -41,11 +41,13 @@ Partial Public Class MainDialog
         If AutoUpload = "" Then
             ' The first handle is opened read-only, so the key is reopened writable before the
             ' default is stored.
+            regKey.Close()
             regKey = reg.OpenSubKey(keyvalue, True)
 
             regKey.SetValue(REGvalue, AutoUploadValue)
             AutoUpload = regKey.GetValue(REGvalue, "")
         End If
+        regKey.Close()
 
         '-- Set Radio button checks for  Auto/Manual upload online
         If AutoUpload = "True" Then
@@ -258,6 +260,7 @@ Partial Public Class MainDialog
 
         '-- Download from TorvaNo ONLINE Database
         deltaQDBApp.DownloadFromDeltaQDBAsync(frmDeltaQDBDownload.GetCheckedSN)
+        frmDeltaQDBDownload.Dispose()
     End Sub
 
     Private Sub UploadToDeltaQDBToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles UploadToDeltaQDBToolStripMenuItem.Click
@@ -436,6 +439,7 @@ Partial Public Class MainDialog
         Else
             disclaimer = False
         End If
+        regKey.Close()
 
         If disclaimer = True Then
 

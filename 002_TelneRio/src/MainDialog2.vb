@@ -184,9 +184,10 @@ Partial Public Class MainDialog
             Me.Cursor = Cursors.Default
 
         Catch ErrObj As Exception
-            ' An exception is written to Trace and the function still returns True. Only Cancel or
-            ' a failed save return False.
+            ' An exception is written to Trace and, like Cancel or a failed save, returns False.
             Trace.WriteLine(ErrObj.Message)
+            Me.Cursor = Cursors.Default
+            Return False
         Finally
         End Try
 
@@ -330,6 +331,8 @@ Partial Public Class MainDialog
 
         Catch ErrObj As Exception
             Trace.WriteLine(ErrObj.Message)
+            Me.Cursor = Cursors.Default
+            MsgBox(ErrObj.Message, MsgBoxStyle.Exclamation)
         Finally
         End Try
 
@@ -720,11 +723,13 @@ Partial Public Class MainDialog
                 If lstSoftware.SelectedItem IsNot Nothing Then
 
                     Dim enc As New EncFile
-                    enc.ReadENC((algPath & "\" & CStr(lstSoftware.SelectedItem)))
+                    If Not enc.ReadENC((algPath & "\" & CStr(lstSoftware.SelectedItem))) Then
+                        Me.Cursor = Cursors.Default
+                        MsgBox("Could not read " + CStr(lstSoftware.SelectedItem) + ".", MsgBoxStyle.Exclamation)
 
                     ' A software file is refused only when it has SoftwareLow content and the
                     ' charger fails the low-memory check.
-                    If WillChargerAcceptENC(enc) Then
+                    ElseIf WillChargerAcceptENC(enc) Then
 
                         statusApp.StopWork()
                         programmerApp.ProgramEncFileAsync(enc)
@@ -791,16 +796,16 @@ Partial Public Class MainDialog
                                         strAlgUploadDef = frmAlg.SelectedAlgorithm
                                         Dim enc As New EncFile
 
-                                        ' nSetDefAlgIdAsync is taken from the first algorithm row,
-                                        ' and only when the chosen file reads successfully.
+                                        ' nSetDefAlgIdAsync is taken from the first algorithm row, and
+                                        ' the default is set only when the chosen file reads.
                                         If enc.ReadENC(algPath + "\" + strAlgUploadDef) Then
                                             Dim arAlg As EncFile.AlgorithmRow
 
                                             arAlg = enc.Algorithm(0)
                                             nSetDefAlgIdAsync = arAlg.algId
-                                        End If
 
-                                        DoSetDefaultAlg = True
+                                            DoSetDefaultAlg = True
+                                        End If
                                     Else
                                         ' do not proceed with download
                                     End If
@@ -933,6 +938,7 @@ Partial Public Class MainDialog
         ' Writing under LocalMachine needs write access to that key.
         keyToQueryEdit = ourKey.OpenSubKey(strDRWKey, True)
         keyToQueryEdit.SetValue(strRegName, strRegValue)
+        keyToQueryEdit.Close()
 
     End Sub
 
@@ -966,10 +972,12 @@ Partial Public Class MainDialog
         strRegValue = CStr(keyToQueryEdit.GetValue(strRegName, ""))
 
         If strRegValue = "" Then
+            keyToQueryEdit.Close()
             keyToQueryEdit = ourKey.OpenSubKey(strDRWKey, True)
             keyToQueryEdit.SetValue(strRegName, strDefaultVal)
             strRegValue = CStr(keyToQueryEdit.GetValue(strRegName, ""))
         End If
+        keyToQueryEdit.Close()
 
         ' Only the exact string "True" turns on auto download; any other stored text means manual.
         If (strRegValue = "True") Then
@@ -1005,6 +1013,7 @@ Partial Public Class MainDialog
 
         keyToQueryEdit = ourKey.OpenSubKey(strDRWKey, True)
         keyToQueryEdit.SetValue(strRegName, strRegValue)
+        keyToQueryEdit.Close()
 
     End Sub
 

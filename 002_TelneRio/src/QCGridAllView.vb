@@ -556,19 +556,24 @@ Public Class QCGridAllView
         AddNewBatteryItems(partObjRows, sysEventList, nLastBattSysEventID)
         AddChargeItems(partObjRows, chgEventList)
         ' Order matters. System events up to the last new-battery event come first, then
-        ' charges are appended after them, and only then does InsertItem place each system
+        ' charges are appended after them, and only then does InsertItem place each later system
         ' event that is not NEW_BATT_DETECTED among the charges by charge event number.
         IntersperseEventItems(partObjRows, sysEventList, nLastBattSysEventID)
     End Sub
 
     Private Function IntersperseEventItems(ByRef partObjRows As List(Of Object()), ByRef sysEventList As List(Of SystemEventStruct), ByVal nLastBattSysEventID As Integer) As Boolean
         Dim addedItems As Boolean = False
+        ' AddNewBatteryItems already added the events up to the last new-battery event.
+        Dim bAddedByBattery As Boolean = (nLastBattSysEventID > -1)
         If ((Not IsNothing(sysEventList))) Then
             For curSysEventItem As Integer = 0 To sysEventList.Count - 1
                 Dim afterSysEventItem As SystemEventStruct = sysEventList(curSysEventItem)
-                If Not (afterSysEventItem.nEventType = QuiqCharger.SystemEventType.NEW_BATT_DETECTED) Then
+                If Not bAddedByBattery AndAlso Not (afterSysEventItem.nEventType = QuiqCharger.SystemEventType.NEW_BATT_DETECTED) Then
                     InsertItem(partObjRows, nLastBattSysEventID, afterSysEventItem)
                     addedItems = True
+                End If
+                If afterSysEventItem.nEventType = QuiqCharger.SystemEventType.NEW_BATT_DETECTED AndAlso afterSysEventItem.nEventNum = nLastBattSysEventID Then
+                    bAddedByBattery = False
                 End If
             Next
         End If

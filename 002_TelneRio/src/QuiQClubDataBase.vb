@@ -580,7 +580,8 @@ Public Class QuiQClubDataBase
     End Function
 
     Public Function TotalUniqueChargers(ByVal rType As QuiQClubRecordType) As Integer
-        Return CommandScalar("SELECT DISTINCT COUNT(ChargerSN) FROM " & m_chargeEvents.TableName())
+        Dim SNVar As String = If(rType = QuiQClubRecordType.System, "ChargerSNSys", "ChargerSN")
+        Return CommandScalar("SELECT COUNT(*) FROM (SELECT DISTINCT " & SNVar & " FROM " & GetTable(rType).TableName() & ")")
     End Function
 
     ''' <summary>
@@ -1337,7 +1338,7 @@ Public Class QuiQClubDataBase
 
                 ' Upload time and app version are not compared, so the same event read at two
                 ' different times counts as a duplicate.
-                If (ce.nEventType = chargeEvent.nEventType AndAlso ce.nAlgID = chargeEvent.nAlgID AndAlso ce.nAlgVer = chargeEvent.nAlgVer AndAlso ce.nChgStatusFinal = chargeEvent.nChgStatusFinal AndAlso ce.nChgStatusCumulative = chargeEvent.nChgStatusCumulative AndAlso ce.nChgFaultsFinal = chargeEvent.nChgFaultsFinal AndAlso ce.nChgFaultsCumulative = chargeEvent.nChgFaultsCumulative AndAlso ce.nChgExceptionsFinal = chargeEvent.nChgExceptionsFinal AndAlso ce.nChgExceptionsCumulative = chargeEvent.nChgExceptionsCumulative AndAlso ce.nTerminationReason = chargeEvent.nTerminationReason AndAlso ce.nBatteryVoltageFinal = chargeEvent.nBatteryVoltageFinal AndAlso ce.nInternalTempFinal = chargeEvent.nInternalTempFinal AndAlso ce.nBatteryTempFinalRaw = chargeEvent.nBatteryTempFinalRaw AndAlso ce.nChgDurationSec = chargeEvent.nChgDurationSec AndAlso ce.nChgAH = chargeEvent.nChgAH AndAlso ce.nTotChgDurationSec = chargeEvent.nTotChgDurationSec AndAlso ce.nTotChgAH = chargeEvent.nTotChgAH AndAlso ce.nTotCharges = chargeEvent.nTotCharges AndAlso ce.nTotCompleteCharges = chargeEvent.nTotCompleteCharges AndAlso ce.nTotTerminatedAlgDisable = chargeEvent.nTotTerminatedAlgDisable AndAlso ce.nTotTerminatedACFail = chargeEvent.nTotTerminatedACFail AndAlso ce.nTotTerminatedExtDisable = chargeEvent.nTotTerminatedExtDisable AndAlso ce.nTotTerminatedDCOutOfRange = chargeEvent.nTotTerminatedDCOutOfRange AndAlso ce.nTotMaintenanceCycles = chargeEvent.nTotMaintenanceCycles AndAlso ce.nTotExceptionACBrownout = chargeEvent.nTotExceptionACBrownout AndAlso ce.nTotExceptionACOutOfRange = chargeEvent.nTotExceptionACOutOfRange AndAlso ce.nTotExceptionACUnderTemp = chargeEvent.nTotExceptionACUnderTemp AndAlso ce.nTotExceptionThermalCutback = chargeEvent.nTotExceptionThermalCutback AndAlso ce.nTotExceptionThermalShutdown = chargeEvent.nTotExceptionThermalShutdown AndAlso ce.nTotFaultLowBatteryVoltage = chargeEvent.nTotFaultLowBatteryVoltage AndAlso ce.nTotFaultHighBatteryVoltage = chargeEvent.nTotFaultHighBatteryVoltage AndAlso ce.nTotFaultChgTimeout = chargeEvent.nTotFaultChgTimeout AndAlso ce.nTotFaultOverTemp = chargeEvent.nTotFaultOverTemp AndAlso ce.nTotFaultBatteryDefective = chargeEvent.nTotFaultBatteryDefective AndAlso ce.nTotFaultQuiQInternal = chargeEvent.nTotFaultQuiQInternal AndAlso ce.nTotFaultBatteryTemp = chargeEvent.nTotFaultBatteryTemp AndAlso ce.nPerCellFactor = chargeEvent.nPerCellFactor) Then
+                If (ce.nEventType = chargeEvent.nEventType AndAlso ce.nAlgID = chargeEvent.nAlgID AndAlso ce.nAlgVer = chargeEvent.nAlgVer AndAlso ce.nChgStatusFinal = chargeEvent.nChgStatusFinal AndAlso ce.nChgStatusCumulative = chargeEvent.nChgStatusCumulative AndAlso ce.nChgFaultsFinal = chargeEvent.nChgFaultsFinal AndAlso ce.nChgFaultsCumulative = chargeEvent.nChgFaultsCumulative AndAlso ce.nChgExceptionsFinal = chargeEvent.nChgExceptionsFinal AndAlso ce.nChgExceptionsCumulative = chargeEvent.nChgExceptionsCumulative AndAlso ce.nTerminationReason = chargeEvent.nTerminationReason AndAlso ce.nBatteryVoltageFinal = chargeEvent.nBatteryVoltageFinal AndAlso ce.nInternalTempFinal = chargeEvent.nInternalTempFinal AndAlso ce.nBatteryTempFinalRaw = chargeEvent.nBatteryTempFinalRaw AndAlso ce.nChgDurationSec = chargeEvent.nChgDurationSec AndAlso ce.nChgAH = chargeEvent.nChgAH AndAlso ce.nTotChgDurationSec = chargeEvent.nTotChgDurationSec AndAlso ce.nTotChgAH = chargeEvent.nTotChgAH AndAlso ce.nTotCharges = chargeEvent.nTotCharges AndAlso ce.nTotCompleteCharges = chargeEvent.nTotCompleteCharges AndAlso ce.nTotCompleteEqCharges = chargeEvent.nTotCompleteEqCharges AndAlso ce.nTotTerminatedAlgDisable = chargeEvent.nTotTerminatedAlgDisable AndAlso ce.nTotTerminatedACFail = chargeEvent.nTotTerminatedACFail AndAlso ce.nTotTerminatedExtDisable = chargeEvent.nTotTerminatedExtDisable AndAlso ce.nTotTerminatedDCOutOfRange = chargeEvent.nTotTerminatedDCOutOfRange AndAlso ce.nTotMaintenanceCycles = chargeEvent.nTotMaintenanceCycles AndAlso ce.nTotExceptionACBrownout = chargeEvent.nTotExceptionACBrownout AndAlso ce.nTotExceptionACOutOfRange = chargeEvent.nTotExceptionACOutOfRange AndAlso ce.nTotExceptionACUnderTemp = chargeEvent.nTotExceptionACUnderTemp AndAlso ce.nTotExceptionThermalCutback = chargeEvent.nTotExceptionThermalCutback AndAlso ce.nTotExceptionThermalShutdown = chargeEvent.nTotExceptionThermalShutdown AndAlso ce.nTotFaultLowBatteryVoltage = chargeEvent.nTotFaultLowBatteryVoltage AndAlso ce.nTotFaultHighBatteryVoltage = chargeEvent.nTotFaultHighBatteryVoltage AndAlso ce.nTotFaultChgTimeout = chargeEvent.nTotFaultChgTimeout AndAlso ce.nTotFaultOverTemp = chargeEvent.nTotFaultOverTemp AndAlso ce.nTotFaultBatteryDefective = chargeEvent.nTotFaultBatteryDefective AndAlso ce.nTotFaultQuiQInternal = chargeEvent.nTotFaultQuiQInternal AndAlso ce.nTotFaultBatteryTemp = chargeEvent.nTotFaultBatteryTemp AndAlso ce.nPerCellFactor = chargeEvent.nPerCellFactor) Then
                     bDupe = True
                     Exit For
                 End If
@@ -1647,17 +1648,17 @@ Public Class QuiQClubDataBase
     End Sub
 
     ''' <summary>
-    ''' Dictionary.Add throws ArgumentException on a repeated key, so the table must hold at most
-    ''' one row per serial number and event number. AddEvents keeps that rule by deleting before
-    ''' inserting. The key is the serial followed directly by the event number, e.g. "AB12" and 7
-    ''' give "AB127". The loop starts at 1 to skip the header line returned first.
+    ''' One entry per serial number and event number: of rows that repeat one (an import can bring
+    ''' the same event read at another time), the last one read stays. The key is the serial
+    ''' followed directly by the event number, e.g. "AB12" and 7 give "AB127". The loop starts at
+    ''' 1 to skip the header line returned first.
     ''' </summary>
     Public Sub CacheChargeEventTable()
         m_cachedChargedTableRow.Clear()
         Dim strList() As String = GetAllChargeEventsSorted()
         For i As Integer = 1 To strList.Length - 1
             Dim arrStr() As String = Split(CStr(strList.GetValue(i)), ",")
-            m_cachedChargedTableRow.Add(arrStr(0) & arrStr(1), CStr(strList.GetValue(i)))
+            m_cachedChargedTableRow(arrStr(0) & arrStr(1)) = CStr(strList.GetValue(i))
         Next
     End Sub
 
@@ -1669,7 +1670,7 @@ Public Class QuiQClubDataBase
         Dim strList() As String = GetAllSystemEventsSorted()
         For i As Integer = 1 To strList.Length - 1
             Dim arrStr() As String = Split(CStr(strList.GetValue(i)), ",")
-            m_cachedSystemTableRow.Add(arrStr(0) & arrStr(1), CStr(strList.GetValue(i)))
+            m_cachedSystemTableRow(arrStr(0) & arrStr(1)) = CStr(strList.GetValue(i))
         Next
     End Sub
 
@@ -1682,7 +1683,7 @@ Public Class QuiQClubDataBase
         Dim strList() As String = GetAllProgramEventsSorted()
         For i As Integer = 1 To strList.Length - 1
             Dim arrStr() As String = Split(CStr(strList.GetValue(i)), ",")
-            m_cachedProgramTableRow.Add(arrStr(0) & arrStr(1), CStr(strList.GetValue(i)))
+            m_cachedProgramTableRow(arrStr(0) & arrStr(1)) = CStr(strList.GetValue(i))
         Next
     End Sub
 

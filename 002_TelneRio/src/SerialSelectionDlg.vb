@@ -83,7 +83,7 @@ Public Class SerialSelectionDlg
             Dim lstSn As List(Of String) = Nothing
             Select Case type
                 Case DelImExType.DeleteDB
-                    lstSn = GetListOfSN()
+                    lstSn = New List(Of String)
                     ' The right list holds the serial numbers to remove.
                     For Each itm As ListViewItem In outputListView.Items
                         Dim strSN As String = itm.Text
@@ -205,14 +205,14 @@ Public Class SerialSelectionDlg
         Dim strOpenFileName As String = ""
         Dim strOpenDir As String = ""
         Dim strPath As String = edtFileName.Text.Trim
-        If Not IsCurrentPathValid(strPath, m_fileExtCSV, strOpenFileName, strOpenDir) Then
+        If Not IsCurrentPathValid(strPath, m_fileExtDB, strOpenFileName, strOpenDir) Then
             strOpenDir = Application.StartupPath
         End If
 
         Dim ofDlg As New OpenFileDialog
         With ofDlg
             .FileName = ""
-            .InitialDirectory = strPath
+            .InitialDirectory = strOpenDir
             .Filter = m_dbFilter
         End With
 

@@ -19,6 +19,8 @@ Public Class SetChargeStateDlg
             m_nState = Convert.ToInt32(strVal)
         Catch ex As Exception
             Trace.WriteLine(ex.Message)
+            ' Text that is not a number is refused like a value out of range.
+            Return False
         End Try
 
         ' Accepted range is -1 to 31 inclusive, matching the label text; anything outside keeps

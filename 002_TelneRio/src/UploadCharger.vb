@@ -230,6 +230,7 @@ Partial Public Class UploadCharger
                 m_lastPath = System.IO.Path.GetDirectoryName(dlgOpen.FileName)
             End If
         End If
+        dlgOpen.Dispose()
     End Sub
 
     ''' <summary>
@@ -240,7 +241,7 @@ Partial Public Class UploadCharger
     ''' <remarks></remarks>
     Private Sub edtSelect_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles edtSelect.TextChanged
         ' The path is read only if it has more than four characters, names an existing file, and
-        ' ends in ".mdb" in any case. Anything else that fails the first test scrubs the display.
+        ' ends in ".mdb" in any case. Anything else scrubs the display.
         Dim strReturned As String = edtSelect.Text
 
         ' make sure that the string is valid
@@ -248,9 +249,10 @@ Partial Public Class UploadCharger
 
             '' read in data
             If (Strings.Right(strReturned, 4).ToLower() = "." & m_fileExt) Then
-                ' Reached for an existing file whose extension matches. An existing file with any
-                ' other extension leaves the display untouched.
+                ' Reached for an existing file whose extension matches.
                 ReadInData(strReturned)
+            Else
+                ScrubDisplay()
             End If
         Else
             ' This disables OK until a valid file is read again.
@@ -442,13 +444,14 @@ Partial Public Class UploadCharger
             ClearEventQueues()
 
             '' start uploading to charger that we are connected to
-            WriteEventQueues(oeOutput)
-            ' The return value reflects only the parse step and, if requested, the serial rewrite.
-            ' The queues are cleared before writing begins.
-            If (bReplaceSN = True) Then
-                bRet = ReplaceSN(strSN)
-            Else
-                bRet = True
+            ' The queues are cleared before writing begins. An event the charger refuses, or an
+            ' empty output list, fails the upload and the serial number is not rewritten.
+            If (WriteEventQueues(oeOutput)) Then
+                If (bReplaceSN = True) Then
+                    bRet = ReplaceSN(strSN)
+                Else
+                    bRet = True
+                End If
             End If
         End If
         Return bRet
@@ -1802,11 +1805,11 @@ Partial Public Class UploadCharger
             '' to the charger, if found
             For i As Integer = 0 To (arrSN.Count - 1) Step 1
                 ' This compares against the full list, including entries kept out of the combo. If
-                ' the connected serial number was filtered out, FindString returns -1 and the
+                ' the connected serial number was filtered out, FindStringExact returns -1 and the
                 ' selection is cleared.
                 If (m_strSN = arrSN.Item(i)) Then
                     '' get S/N that we are connected to
-                    nIdx = cbSerialNumber.FindString(m_strSN)
+                    nIdx = cbSerialNumber.FindStringExact(m_strSN)
 
                     ' highlight this one that found
                     cbSerialNumber.SelectedIndex = nIdx

@@ -164,8 +164,11 @@ Public Class frmCOMSettings
             Return False
         End If
 
-        ' The last listed port is preselected. The stored PORTNAME is not read.
+        ' The stored PORTNAME is preselected when it is listed, else the last listed port.
         cmbPort.Text = CStr(cmbPort.Items(cmbPort.Items.Count - 1))
+        If (params.TryGetValue("PORTNAME", val)) AndAlso cmbPort.Items.Contains(val) Then
+            cmbPort.Text = val
+        End If
         ' The text is cleared first, so a stored baud rate that matches no item leaves the box
         ' empty. A missing key falls back to the first item.
         cmbBaudrate.Text = ""

@@ -9,7 +9,7 @@ Public Class frmDeltaQDBDownload
     ''' </summary>
     Public Sub Initialize()
 
-        Dim cn As MySqlConnection
+        Dim cn As MySqlConnection = Nothing
         Dim da As MySqlDataAdapter
 
         Try
@@ -49,10 +49,10 @@ Public Class frmDeltaQDBDownload
 
             Next
 
-            cn.Close()
-
         Catch myerror As MySqlException
-
+            MsgBox(myerror.Message, MsgBoxStyle.Exclamation)
+        Finally
+            If cn IsNot Nothing Then cn.Close()
         End Try
 
     End Sub

@@ -54,6 +54,7 @@ Public Class frmDisclaimer
 
         regKey = keyHKLM.OpenSubKey(appSubKey, True)
         regKey.SetValue(paramType, bKey)
+        regKey.Close()
 
         ' This is made up; can be anything.    
         name = "OnlineDBDisclaimer"
@@ -63,6 +64,7 @@ Public Class frmDisclaimer
 
         regKey = keyHKLM.OpenSubKey(appSubKey, True)
         regKey.SetValue(name, sDisclaimer)
+        regKey.Close()
         Me.Close()
 
 

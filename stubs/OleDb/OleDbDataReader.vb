@@ -41,6 +41,10 @@ Namespace Global.System.Data.OleDb
             End Get
         End Property
 
+        Public Sub Close()
+            Me.m_reader.Close()
+        End Sub
+
     End Class
 
 End Namespace

@@ -26,8 +26,8 @@ Namespace TorvaNo.Communications
     ''' A serial port and its settings.
     ''' </summary>
     ''' <remarks>
-    ''' Settings at start: PORTNAME COM1, BAUDRATE 9600, PARITY N, DATABITS 8, STOPBITS 1,
-    ''' SINGLEWIRE True.
+    ''' Settings at start: no PORTNAME (no port chosen until the program configures one), BAUDRATE
+    ''' 9600, PARITY N, DATABITS 8, STOPBITS 1, SINGLEWIRE True.
     ''' </remarks>
     Public MustInherit Class AbstractPort
         Private Shared ReadOnly BAUDRATES() As String = {"9600", "14400", "19200", "38400", "57600"}
@@ -36,7 +36,7 @@ Namespace TorvaNo.Communications
         Private m_config As New ConfigureDictionary
 
         Protected Sub New()
-            m_config("PORTNAME") = "COM1"
+            m_config("PORTNAME") = ""
             m_config("BAUDRATE") = "9600"
             m_config("PARITY") = "N"
             m_config("DATABITS") = "8"

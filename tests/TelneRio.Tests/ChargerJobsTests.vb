@@ -130,6 +130,13 @@ Public Class ChargerJobsTests
                 Assert.False(dlg.picUp.Enabled)
                 Assert.True(dlg.picLeft.Enabled)
 
+                ' User mode: the Charge Event tab offers the summary for software 3 or higher.
+                dlg.tabContain.SelectedTab = dlg.tpChargeEventsUser
+                IO.File.WriteAllText(file, CONNECTED_CHARGER.Replace("SOFTWARE=3.1.0.12", "SOFTWARE=4.0.0.1"))
+                WaitFor(Function() dlg.txtStatus.Text.Contains("v4.0.0.1"))
+                Assert.True(dlg.ChargerSummaryButton.Visible)
+                Assert.False(dlg.lblChargeEventDisable1.Visible)
+
                 IO.File.Delete(file)
                 WaitFor(Function() dlg.txtStatus.Text.StartsWith("No Connection"))
                 Assert.False(dlg.picRight.Enabled Or dlg.picUp.Enabled Or dlg.picLeft.Enabled Or dlg.lstCharger.Enabled)
@@ -141,6 +148,7 @@ Public Class ChargerJobsTests
     Public Sub ComSettingsAtStartAndFromTheMenuChooseThePortTheChargerIsOn()
         UseCharger("PORTS=COM1,DQUSB0,COM3" & vbLf & "PORT=DQUSB0" & vbLf & "SERIAL=DQCM02222" & vbLf & "SOFTWARE=3.1.0.12" & vbLf)
         Dim before As String = Nothing
+        Dim reopened As String = Nothing
         Dim after As String = Nothing
         RunOnUiThread(
             Sub()
@@ -166,6 +174,16 @@ Public Class ChargerJobsTests
                                     End Function)
                                 dlg.BeginInvoke(New Action(Sub() CallPrivate(dlg, "SetCOMPortToolStripMenuItem_Click", Nothing, EventArgs.Empty)))
                             ElseIf stage = 1 AndAlso dlg.txtStatus.Text.StartsWith("Connected") Then
+                                stage = 2
+                                ' Opened again, the dialog offers the port in use.
+                                driver.OnForm(Of frmCOMSettings)(
+                                    Function(f)
+                                        reopened = f.cmbPort.Text
+                                        f.butOk.PerformClick()
+                                        Return True
+                                    End Function)
+                                dlg.BeginInvoke(New Action(Sub() CallPrivate(dlg, "SetCOMPortToolStripMenuItem_Click", Nothing, EventArgs.Empty)))
+                            ElseIf stage = 2 AndAlso reopened IsNot Nothing Then
                                 after = dlg.txtStatus.Text
                                 dlg.Close()
                                 Return True
@@ -177,6 +195,7 @@ Public Class ChargerJobsTests
                 End Using
             End Sub, 90)
         Assert.Equal("COM3", before)
+        Assert.Equal("DQUSB0", reopened)
         Assert.Contains("DQCM02222", after)
     End Sub
 
@@ -209,6 +228,13 @@ Public Class ChargerJobsTests
         Const SERIAL As String = "DQCM04444"
         WithMainDialog(CONNECTED_CHARGER.Replace("DQCM01234", SERIAL) & EVENTS, "",
             Sub(dlg, driver, file)
+                ' The table already holds one event of another charger read at two times, as an
+                ' import of another database brings it.
+                Dim db As QuiQClubDataBase = LocalDatabase(dlg)
+                For Each readAt As DateTime In {New DateTime(2024, 1, 5), New DateTime(2024, 3, 9)}
+                    db.AddChargeEvent(New QuiQClubDataBase.ChargeEventStruct With {.strChargerSN = "DQCM04443", .nEventNum = 1, .nEventType = 1, .timeUpload = db.GetTimeString(readAt)})
+                Next
+                Assert.Equal(2, Stored(dlg, "DQCM04443", QuiQClubDataBase.QuiQClubRecordType.Charge).Length)
                 ' File > Receive Charger Events
                 CallPrivate(dlg, "UploadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
                 WaitFor(Function() Stored(dlg, SERIAL, QuiQClubDataBase.QuiQClubRecordType.Program).Length = 1)
@@ -224,6 +250,7 @@ Public Class ChargerJobsTests
                     WaitFor(Function() Stored(dlg, SERIAL, QuiQClubDataBase.QuiQClubRecordType.Charge).Length = 2)
                 Finally
                     CallPrivate(dlg, "ManualDownloadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                    db.ClearFromDB(New List(Of String) From {"DQCM04443"})
                 End Try
                 Assert.Empty(driver.Messages)
             End Sub)
@@ -253,6 +280,20 @@ Public Class ChargerJobsTests
                 WaitFor(Function() dlg.txtStatus.Text.Contains("software v3.2.0.1"))
                 Assert.Equal("3.2.0.1", Scalar(file, "SOFTWARE"))
                 Assert.Empty(driver.Messages)
+
+                ' A default whose file name is not algidNN-vM_m.enc is set, and its system event is
+                ' told to have failed.
+                IO.File.WriteAllText(file, NO_ALGORITHMS)
+                WriteEnc(folder, "custom.enc", "ALGORITHM id=17 version=1.0 data=0A")
+                WaitFor(Function() dlg.lstCharger.Items.Count = 0 AndAlso dlg.lstAlgorithm.Items.Contains("custom.enc"))
+                driver.OnForm(Of frmSetDefaultAlg)(Function(f) ChooseDefault(f, "custom.enc"))
+                dlg.lstSoftware.ClearSelected()
+                dlg.lstAlgorithm.SelectedItem = "custom.enc"
+                CallPrivate(dlg, "picRight_Click_1", Nothing, EventArgs.Empty)
+                WaitFor(Function() driver.Messages.Count = 1 AndAlso dlg.lblProgramming.Text = "Done.")
+                Assert.Equal("Error writing system event for algorithm setting.", driver.Messages(0))
+                Assert.Equal({"17*"}, Algorithms(file))
+                Assert.Equal(Cursors.Default, dlg.Cursor)
             End Sub)
     End Sub
 
@@ -305,14 +346,23 @@ Public Class ChargerJobsTests
                     Assert.Equal(2, driver.Messages.Count)
                     Assert.All(driver.Messages, Sub(m) Assert.Contains("(S/N: DQCM07777)", m))
 
+                    ' Text that is not a number is refused and the dialog stays; then 7 is taken.
                     driver.OnForm(Of SetChargeStateDlg)(
                         Function(f)
+                            f.edtChargeStateSetting.Text = "abc"
+                            f.BeginInvoke(New Action(AddressOf f.OK_Button.PerformClick))
+                            Return True
+                        End Function)
+                    driver.OnForm(Of SetChargeStateDlg)(
+                        Function(f)
+                            If driver.Messages.Count = 2 Then Return False
                             f.edtChargeStateSetting.Text = "7"
                             f.OK_Button.PerformClick()
                             Return True
                         End Function)
                     CallPrivate(dlg, "StepChargingToolStripMenuItem_Click", Nothing, EventArgs.Empty)
                     Assert.Equal("7", Scalar(file, "NEXTSTATE"))
+                    Assert.Equal("Invalid Value!", driver.Messages(2))
 
                     driver.OnForm(Of BatteryCodeDlg)(
                         Function(f)
@@ -322,7 +372,7 @@ Public Class ChargerJobsTests
                         End Function)
                     CallPrivate(dlg, "NewBatteryToolStripMenuItem_Click", Nothing, EventArgs.Empty)
                     Assert.Single(ChargerRecords(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT777"))
-                    Assert.Equal(2, driver.Messages.Count)
+                    Assert.Equal(3, driver.Messages.Count)
                 End Sub)
         Finally
             PassEncryption.OperatorType = mode
@@ -337,6 +387,9 @@ Public Class ChargerJobsTests
         old.SystemEvents.Add(New QuiqCharger.RawGeneralSystemEvent With {.nEventNumber = 1, .nEventType = &H41, .nDateStamp = 12449, .nTimeStamp = 28069, .strBatteryCode = "BAT888"})
         old.ChargeEvents.Add(New QuiqCharger.RawChargeEvent With {.nEventNumber = 1, .nEventType = 1, .nAlgID = 12, .nAlgVerMajor = 3, .nAlgVerMinor = 4, .nAmpHours = 123, .nTotAmpHours = 123, .nTotCharges = 1})
         Call New QuiQClubDataBase(dbFile, New BackgroundWorker).AddEvents(old, DateTime.Now, "DQCM08888", "1.0", False, False, False)
+        ' Another whose system event is of a type the charger refuses to take
+        old.SystemEvents(0).nEventType = 16
+        Call New QuiQClubDataBase(dbFile, New BackgroundWorker).AddEvents(old, DateTime.Now, "DQCM09999", "1.0", False, False, False)
 
         WithMainDialog(CONNECTED_CHARGER & EVENTS.Replace("nEventNumber=1", "nEventNumber=5"), "",
             Sub(dlg, driver, file)
@@ -354,6 +407,23 @@ Public Class ChargerJobsTests
                 Assert.Single(ChargerRecords(file, "CHARGEEVENT"), Function(r) r.Contains("nEventNumber=1 ") AndAlso r.Contains("nAmpHours=123"))
                 Assert.Single(ChargerRecords(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT888"))
                 Assert.Empty(ChargerRecords(file, "PROGRAMEVENT"))
+
+                ' A refused event fails the upload: the dialog stays and the serial is kept.
+                Dim stayed As Boolean = False
+                driver.OnForm(Of UploadCharger)(
+                    Function(f)
+                        f.chkSelectDB.Checked = False
+                        f.edtSelect.Text = dbFile
+                        f.cbSerialNumber.SelectedItem = "DQCM09999"
+                        f.chkReplaceSN.Checked = True
+                        f.btnOK.PerformClick()
+                        stayed = f.Visible
+                        f.btnCancel.PerformClick()
+                        Return True
+                    End Function)
+                CallPrivate(dlg, "DownloadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                Assert.True(stayed)
+                Assert.Equal("DQCM08888", Scalar(file, "SERIAL"))
             End Sub)
     End Sub
 

@@ -282,7 +282,8 @@ Public Class DatabaseJobsTests
     ''' The Charge Event Database tab: the charge and system grids load their page with the "of N"
     ''' count, the connected charger's rows in white and each charger's latest lifetime amp-hours
     ''' marked; a header click re-sorts from the database; the combined grid shows both kinds,
-    ''' highlighted the same way in both upload-time orders; the Program Events grid loads too.
+    ''' each event once, highlighted the same way in both upload-time orders; the Program Events
+    ''' grid loads too.
     ''' </summary>
     <Fact>
     Public Sub EventGridsShowPageCountsHighlightTheConnectedChargerAndSort()
@@ -290,6 +291,11 @@ Public Class DatabaseJobsTests
         RunOnUiThread(
             Sub()
                 Dim db As QuiQClubDataBase = NewSeededDatabase()
+                ' DQCM05555 had an algorithm set (2) before its latest new battery (3).
+                For Each ev As Integer() In {({2, 64}), ({3, 65})}
+                    db.AddSystemEvent(New QuiQClubDataBase.SystemEventStruct With {.strChargerSN = "DQCM05555", .nEventNum = ev(0), .nEventType = ev(1),
+                        .timeUpload = db.GetTimeString(UPLOAD_TIME), .nDateStamp = 11430, .nTimeStamp = 14597, .strAppVer = "3.0.0.0"})
+                Next
                 Dim chgr As AbstractCharger = ReceiveChargerEvents(db)
                 Using form As New Form
                     Dim chargeGrid As New QCChargeGridView With {.fromField = New TextBox, .toField = New TextBox, .numlabel = New Label}
@@ -304,8 +310,9 @@ Public Class DatabaseJobsTests
                     progGrid.Init(db, chgr)
 
                     Assert.Equal("of      8   Charge Events", chargeGrid.numlabel.Text)
-                    Assert.Equal("of      3   System Events", systemGrid.numlabel.Text)
-                    Assert.Equal(11, allGrid.Rows.Count)
+                    Assert.Equal("of      5   System Events", systemGrid.numlabel.Text)
+                    ' Each event once in the combined grid
+                    Assert.Equal(13, allGrid.Rows.Count)
                     Assert.Equal(1, progGrid.Rows.Count)
                     For Each grid As DataGridView In New DataGridView() {chargeGrid, systemGrid, allGrid}
                         For Each row As DataGridViewRow In grid.Rows

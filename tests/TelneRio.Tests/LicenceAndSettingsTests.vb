@@ -18,7 +18,9 @@ Public Class LicenceAndSettingsTests
     End Sub
 
     ''' <summary>
-    ''' Runs the action on the program's key and puts the values it may change back afterwards.
+    ''' Runs the action on the program's key and puts the values it may change back afterwards,
+    ''' through a new handle: when the program closes its handle to the key, Mono takes writing
+    ''' away from every other handle to it.
     ''' </summary>
     Private Shared Sub WithSettings(ByVal action As Action(Of RegistryKey))
         Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(KEY_PATH)
@@ -26,16 +28,27 @@ Public Class LicenceAndSettingsTests
             Try
                 action(key)
             Finally
-                For Each setting As KeyValuePair(Of String, Object) In saved
-                    If setting.Value Is Nothing Then
-                        key.DeleteValue(setting.Key, False)
-                    Else
-                        key.SetValue(setting.Key, setting.Value)
-                    End If
-                Next
+                Using restore As RegistryKey = Registry.LocalMachine.CreateSubKey(KEY_PATH)
+                    For Each setting As KeyValuePair(Of String, Object) In saved
+                        If setting.Value Is Nothing Then
+                            restore.DeleteValue(setting.Key, False)
+                        Else
+                            restore.SetValue(setting.Key, setting.Value)
+                        End If
+                    Next
+                End Using
             End Try
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A value of the program's key, read through a new handle (see WithSettings).
+    ''' </summary>
+    Private Shared Function Setting(ByVal name As String) As Object
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(KEY_PATH)
+            Return key.GetValue(name)
+        End Using
+    End Function
 
     ''' <summary>
     ''' A text in the registration layout (PassEncryption's remarks) for a live licence with a
@@ -196,8 +209,8 @@ Public Class LicenceAndSettingsTests
                             Return True
                         End Function,
                         Sub(dlg) autoChecked = dlg.AutoUploadDBToolStripMenuItem.Checked)
-                Assert.Equal("False", key.GetValue("OnlineDBDisclaimer"))
-                Assert.Equal("False", key.GetValue("UserAutoUpload"))
+                Assert.Equal("False", Setting("OnlineDBDisclaimer"))
+                Assert.Equal("False", Setting("UserAutoUpload"))
             End Sub)
         Assert.True(shown)
         Assert.False(autoChecked)
@@ -226,7 +239,7 @@ Public Class LicenceAndSettingsTests
                             dlg.AutoUploadDBToolStripMenuItem.PerformClick()
                         End Sub)
                 RunMain(submit, Sub(dlg) nextStart = {dlg.AutoDownloadToolStripMenuItem.Checked, dlg.AutoUploadDBToolStripMenuItem.Checked})
-                Assert.Equal({"True", "True", "True"}, {"OnlineDBDisclaimer", "UserAutoUpload", "UserAutoDownload"}.Select(Function(n) key.GetValue(n)))
+                Assert.Equal({"True", "True", "True"}, {"OnlineDBDisclaimer", "UserAutoUpload", "UserAutoDownload"}.Select(Function(n) Setting(n)))
             End Sub)
         Assert.Equal({False, False}, firstStart)
         Assert.Equal(1, shown)

@@ -126,8 +126,9 @@ Public Class OnlineDatabaseTests
     End Sub
 
     ''' <summary>
-    ''' Server unreachable: the check greys the online menus, Get From TorvaNo DB lists nothing,
-    ''' and its download still ends in the completion that gives back what the handler stopped.
+    ''' Server unreachable: the check greys the online menus, Get From TorvaNo DB says so and lists
+    ''' nothing, and its download still ends in the completion that gives back what the handler
+    ''' stopped.
     ''' </summary>
     <Fact>
     Public Sub UnreachableServerGreysTheMenusAndGetFromStillGivesTheWindowBack()
@@ -159,6 +160,8 @@ Public Class OnlineDatabaseTests
                 Assert.True(dlg.cbSeparate.Enabled)
                 Assert.True(dlg.gridChargeView.Enabled AndAlso dlg.gridChargeView.Visible)
                 Assert.True(dlg.gridAllView.Enabled)
+                Assert.Single(driver.Messages, Function(m) m.StartsWith("Unable to connect"))
+                driver.Messages.Clear()
             End Sub, PassEncryption.StartupMode.Developer)
         Assert.Equal(0, listed)
     End Sub
