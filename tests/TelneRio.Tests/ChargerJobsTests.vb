@@ -393,36 +393,33 @@ Public Class ChargerJobsTests
 
         WithMainDialog(CONNECTED_CHARGER & EVENTS.Replace("nEventNumber=1", "nEventNumber=5"), "",
             Sub(dlg, driver, file)
-                driver.OnForm(Of UploadCharger)(
-                    Function(f)
-                        f.chkSelectDB.Checked = False
-                        f.edtSelect.Text = dbFile
-                        f.cbSerialNumber.SelectedItem = "DQCM08888"
-                        f.chkReplaceSN.Checked = True
-                        f.btnOK.PerformClick()
-                        Return True
-                    End Function)
-                CallPrivate(dlg, "DownloadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                ' Upload to Charger of the serial's events, replacing the serial; True when the
+                ' dialog stayed open after OK.
+                Dim upload As Func(Of String, Boolean) =
+                    Function(sn)
+                        Dim stayed As Boolean = False
+                        driver.OnForm(Of UploadCharger)(
+                            Function(f)
+                                f.chkSelectDB.Checked = False
+                                f.edtSelect.Text = dbFile
+                                f.cbSerialNumber.SelectedItem = sn
+                                f.chkReplaceSN.Checked = True
+                                f.btnOK.PerformClick()
+                                stayed = f.Visible
+                                If stayed Then f.btnCancel.PerformClick()
+                                Return True
+                            End Function)
+                        CallPrivate(dlg, "DownloadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+                        Return stayed
+                    End Function
+                Assert.False(upload("DQCM08888"))
                 Assert.Equal("DQCM08888", Scalar(file, "SERIAL"))
                 Assert.Single(ChargerRecords(file, "CHARGEEVENT"), Function(r) r.Contains("nEventNumber=1 ") AndAlso r.Contains("nAmpHours=123"))
                 Assert.Single(ChargerRecords(file, "SYSTEMEVENT"), Function(r) r.Contains("nEventType=65") AndAlso r.Contains("strBatteryCode=BAT888"))
                 Assert.Empty(ChargerRecords(file, "PROGRAMEVENT"))
 
                 ' A refused event fails the upload: the dialog stays and the serial is kept.
-                Dim stayed As Boolean = False
-                driver.OnForm(Of UploadCharger)(
-                    Function(f)
-                        f.chkSelectDB.Checked = False
-                        f.edtSelect.Text = dbFile
-                        f.cbSerialNumber.SelectedItem = "DQCM09999"
-                        f.chkReplaceSN.Checked = True
-                        f.btnOK.PerformClick()
-                        stayed = f.Visible
-                        f.btnCancel.PerformClick()
-                        Return True
-                    End Function)
-                CallPrivate(dlg, "DownloadToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-                Assert.True(stayed)
+                Assert.True(upload("DQCM09999"))
                 Assert.Equal("DQCM08888", Scalar(file, "SERIAL"))
             End Sub)
     End Sub
