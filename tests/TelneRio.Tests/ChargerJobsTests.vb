@@ -160,29 +160,28 @@ Public Class ChargerJobsTests
                             f.butOk.PerformClick()
                             Return True
                         End Function)
+                    ' Options > Set COM Port: answer sees the dialog, then OK is pressed.
+                    Dim setComPort As Action(Of MainDialog, Action(Of frmCOMSettings)) =
+                        Sub(dlg, answer)
+                            driver.OnForm(Of frmCOMSettings)(
+                                Function(f)
+                                    answer(f)
+                                    f.butOk.PerformClick()
+                                    Return True
+                                End Function)
+                            dlg.BeginInvoke(New Action(Sub() CallPrivate(dlg, "SetCOMPortToolStripMenuItem_Click", Nothing, EventArgs.Empty)))
+                        End Sub
                     Dim stage As Integer = 0
                     driver.OnForm(Of MainDialog)(
                         Function(dlg)
                             If stage = 0 AndAlso dlg.lbDownload.Text.StartsWith("No Connection") Then
                                 stage = 1
-                                ' Options > Set COM Port: the user picks the dongle's port.
-                                driver.OnForm(Of frmCOMSettings)(
-                                    Function(f)
-                                        f.cmbPort.Text = "DQUSB0"
-                                        f.butOk.PerformClick()
-                                        Return True
-                                    End Function)
-                                dlg.BeginInvoke(New Action(Sub() CallPrivate(dlg, "SetCOMPortToolStripMenuItem_Click", Nothing, EventArgs.Empty)))
+                                ' The user picks the dongle's port.
+                                setComPort(dlg, Sub(f) f.cmbPort.Text = "DQUSB0")
                             ElseIf stage = 1 AndAlso dlg.txtStatus.Text.StartsWith("Connected") Then
                                 stage = 2
                                 ' Opened again, the dialog offers the port in use.
-                                driver.OnForm(Of frmCOMSettings)(
-                                    Function(f)
-                                        reopened = f.cmbPort.Text
-                                        f.butOk.PerformClick()
-                                        Return True
-                                    End Function)
-                                dlg.BeginInvoke(New Action(Sub() CallPrivate(dlg, "SetCOMPortToolStripMenuItem_Click", Nothing, EventArgs.Empty)))
+                                setComPort(dlg, Sub(f) reopened = f.cmbPort.Text)
                             ElseIf stage = 2 AndAlso reopened IsNot Nothing Then
                                 after = dlg.txtStatus.Text
                                 dlg.Close()
