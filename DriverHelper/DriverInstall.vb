@@ -177,7 +177,6 @@ Public Class DriverInstall
         Dim strDriverName As String = ""
         Dim TimeOutMs As Integer = 0
         Dim strArguments As String = ""
-        Dim ComPort As String = ""
         Try
 
             ' The choice follows the OS bitness, not the process bitness. A 32-bit setup on 64-bit
@@ -186,7 +185,6 @@ Public Class DriverInstall
                 szPath = "DPInstx64.exe"
             End If
 
-            szPath = szPath + ComPort
             Message = Me.Context.Parameters("MESSAGE")
             strDriverPath = Me.Context.Parameters("DRIVERPATH")
             ' For example, DRIVERPATH "C:\Drv" on 64-bit Windows gives "C:\Drv\DPInstx64.exe". The
@@ -220,10 +218,10 @@ Public Class DriverInstall
             ' Setup waits at most timeoutMs for the driver installer to exit.
             rStatus = WaitForSingleObject(mProcessInfo.hProcess, timeoutMs)
 
-            ' 0 is WAIT_OBJECT_0, meaning the process handle was signalled because the process
-            ' ended. Any other status, such as WAIT_TIMEOUT (258) or WAIT_FAILED (-1), is reported
-            ' in a message box.
-            If rStatus = 0 Then
+            ' WAIT_OBJECT_0 means the process handle was signalled because the process ended. Any
+            ' other status, such as WAIT_TIMEOUT (258) or WAIT_FAILED (-1), is reported in a
+            ' message box.
+            If rStatus = WAIT_OBJECT_0 Then
                 Trace.WriteLine("Process finished.")
             Else
                 Trace.WriteLine("Error WaitForSingleObject")
