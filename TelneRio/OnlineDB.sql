@@ -1,7 +1,7 @@
 -- Online charge event database used by DeltaQDBApp (upload and download) and frmDeltaQDBDownload
 -- (GetChargers). Sets up database, tables, procedure and the program's login on a MySQL or MariaDB
 -- server and can be run again on a database that already has them:
---     mysql -uroot < 002_TelneRio/OnlineDB.sql
+--     mysql -uroot < TelneRio/OnlineDB.sql
 -- The program's connection string is the MySQLConnectionString setting in src/App.config.
 
 CREATE DATABASE IF NOT EXISTS telnerio;

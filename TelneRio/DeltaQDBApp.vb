@@ -8,7 +8,7 @@ Imports TorvaNo.Communications
 ''' server named by MySQLConnectionString and downloads the events of chosen chargers from it into
 ''' the local database. Every job runs on a worker thread, one job at a time, so the event handlers
 ''' must Invoke back onto the UI thread. The server tables are the local ChargeEventTable and
-''' SystemEventTable with a HostName column added (schema: 002_TelneRio/OnlineDB.sql).
+''' SystemEventTable with a HostName column added (schema: TelneRio/OnlineDB.sql).
 ''' </summary>
 Public Class DeltaQDBApp
 
