@@ -173,8 +173,8 @@ Public Class DatabaseJobsTests
                 Using driver As New DialogDriver
                     Dim sourcePath As String = Path.Combine(NewFolder("db"), "seeded.mdb")
                     Dim source As QuiQClubDataBase = NewSeededDatabase(sourcePath)
-                    Dim sourceFile As String = Path.Combine(NewFolder("db"), "source.mdb")
-                    Dim other As New QuiQClubDataBase(sourceFile, New BackgroundWorker)
+                    Dim otherFile As String = Path.Combine(NewFolder("db"), "source.mdb")
+                    Dim other As New QuiQClubDataBase(otherFile, New BackgroundWorker)
                     AddChargerEvents(other, "DQCM08888", 2)
                     AddChargerEvents(other, "DQCM09999", 1)
 
@@ -189,7 +189,7 @@ Public Class DatabaseJobsTests
                     Dim listed As String() = Nothing
                     driver.OnForm(Of SerialSelectionDlg)(
                         Function(dlg)
-                            dlg.edtFileName.Text = sourceFile
+                            dlg.edtFileName.Text = otherFile
                             listed = dlg.inputListView.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
                             dlg.inputListView.Items(0).Selected = True
                             dlg.btnRight.PerformClick()
