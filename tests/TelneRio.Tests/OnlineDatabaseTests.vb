@@ -14,7 +14,7 @@ Imports MySql.Data.MySqlClient
 Public Class OnlineDatabaseTests
     Implements IDisposable
 
-    Private Const SN_PREFIX As String = "I5TEST-"
+    Private Const SN_PREFIX As String = "TEST-"
     Private Const CONNECTION_OK As String = "TorvaNo Charge Event Server Connection OK."
 
     ''' <summary>
