@@ -1012,8 +1012,8 @@ Public Class QuiQClubDataBase
             ' The same keying applies to charge events. The first entry for a key stays, and later
             ' events with that key are not stored here.
             Dim dictStr As String = qc.SerialNumber() & chgEvent.nEventNum
-            Dim existingSysEvent As ChargeEventStruct
-            If (Not m_listConnectedChargeEvents.TryGetValue(dictStr, existingSysEvent)) Then
+            Dim existingChargeEvent As ChargeEventStruct
+            If (Not m_listConnectedChargeEvents.TryGetValue(dictStr, existingChargeEvent)) Then
                 m_listConnectedChargeEvents.Add(dictStr, chgEvent)
             End If
         Next
