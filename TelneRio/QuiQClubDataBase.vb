@@ -1426,14 +1426,14 @@ Public Class QuiQClubDataBase
         Dim nLowWord As Long
         Dim nHighWord As Long
 
-        Dim nLongWordds As Long = (ce.nTotChgDurationSec \ 10)
+        Dim nTotDurat10 As Long = (ce.nTotChgDurationSec \ 10)
 
         ' Lifetime charge time is stored in tens of seconds, split into two 16-bit words. Example:
         ' 1,000,000 s gives 100,000 tens, so the low word is 34464 and the high word is 1.
         ' ParseChargeEvents rebuilds 10 * (1 * 65536 + 34464) = 1,000,000. The masks keep only 32
         ' bits, so a total of 65536 * 65536 tens or more loses its upper bits.
-        nLowWord = nLongWordds And &HFFFF
-        nHighWord = (nLongWordds \ &H10000) And &HFFFF
+        nLowWord = nTotDurat10 And &HFFFF
+        nHighWord = (nTotDurat10 \ &H10000) And &HFFFF
 
         record = record & nLowWord.ToString & ","
         record = record & nHighWord.ToString & ","
