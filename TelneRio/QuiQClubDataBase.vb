@@ -31,7 +31,7 @@ Public Class QuiQClubDataBase
     ''' Holds the full row text of each table, keyed by serial number followed by event number.
     ''' Rebuilt by the Cache methods at the start of AddEvents.
     ''' </summary>
-    Private m_cachedChargedTableRow As New Dictionary(Of String, String)
+    Private m_cachedChargeTableRow As New Dictionary(Of String, String)
     Private m_cachedSystemTableRow As New Dictionary(Of String, String)
     Private m_cachedProgramTableRow As New Dictionary(Of String, String)
 
@@ -1358,7 +1358,7 @@ Public Class QuiQClubDataBase
     ''' </summary>
     Public Function IsChargeEventDuplicateCached(ByVal ce As ChargeEventStruct) As Boolean
         Dim lastStr As String = ""
-        Return m_cachedChargedTableRow.TryGetValue(ce.strChargerSN & ce.nEventNum.ToString, lastStr)
+        Return m_cachedChargeTableRow.TryGetValue(ce.strChargerSN & ce.nEventNum.ToString, lastStr)
     End Function
 
     Public Function IsProgramEventDuplicate(ByVal pe As ProgramEventStruct) As Boolean
@@ -1654,11 +1654,11 @@ Public Class QuiQClubDataBase
     ''' 1 to skip the header line returned first.
     ''' </summary>
     Public Sub CacheChargeEventTable()
-        m_cachedChargedTableRow.Clear()
+        m_cachedChargeTableRow.Clear()
         Dim strList() As String = GetAllChargeEventsSorted()
         For i As Integer = 1 To strList.Length - 1
             Dim arrStr() As String = Split(CStr(strList.GetValue(i)), ",")
-            m_cachedChargedTableRow(arrStr(0) & arrStr(1)) = CStr(strList.GetValue(i))
+            m_cachedChargeTableRow(arrStr(0) & arrStr(1)) = CStr(strList.GetValue(i))
         Next
     End Sub
 
