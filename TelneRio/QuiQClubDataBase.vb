@@ -910,9 +910,9 @@ Public Class QuiQClubDataBase
 
         Try
 
-            Dim strSN As String = chgEvent.strChargerSN & chgEvent.nEventNum
+            Dim strKey As String = chgEvent.strChargerSN & chgEvent.nEventNum
             Dim existingChargeEvent As ChargeEventStruct
-            Return m_listConnectedChargeEvents.TryGetValue(strSN, existingChargeEvent)
+            Return m_listConnectedChargeEvents.TryGetValue(strKey, existingChargeEvent)
 
         Catch ex As Exception
 
@@ -924,9 +924,9 @@ Public Class QuiQClubDataBase
     Public Function GetIsConnectedSystemEvent(ByRef sysEvent As SystemEventStruct) As Boolean
         Try
 
-            Dim strSN As String = sysEvent.strChargerSN & sysEvent.nEventNum
+            Dim strKey As String = sysEvent.strChargerSN & sysEvent.nEventNum
             Dim existingSysEvent As SystemEventStruct
-            Return m_listConnectedSystemEvents.TryGetValue(strSN, existingSysEvent)
+            Return m_listConnectedSystemEvents.TryGetValue(strKey, existingSysEvent)
 
         Catch ex As Exception
 
