@@ -1989,8 +1989,8 @@ Public Class QuiQClubDataBase
     Public Function SaveDatabase(ByVal strSN As String) As Boolean
         Dim bOK As Boolean = False
 
-        Dim dtMe As DateTime = DateTime.Now
-        Dim strFile As String = String.Format("SavedDatabase-{0:D4}-{1:D2}-{2:D2} {3:D2}{4:D2}{5:D2}.mdb", dtMe.Year, dtMe.Month, dtMe.Day, dtMe.Hour, dtMe.Minute, dtMe.Second)
+        Dim dtNow As DateTime = DateTime.Now
+        Dim strFile As String = String.Format("SavedDatabase-{0:D4}-{1:D2}-{2:D2} {3:D2}{4:D2}{5:D2}.mdb", dtNow.Year, dtNow.Month, dtNow.Day, dtNow.Hour, dtNow.Minute, dtNow.Second)
 
         If (strSN.Trim() <> "") Then
             strFile = String.Format("{0}.mdb", strSN.ToUpper().Trim())
