@@ -1312,8 +1312,8 @@ Public Class QuiQClubDataBase
     ''' The result reflects the table as it was when that cache was built.
     ''' </summary>
     Public Function IsSystemEventDuplicateCached(ByVal se As SystemEventStruct) As Boolean
-        Dim lastStr As String = ""
-        Return m_cachedSystemTableRow.TryGetValue(se.strChargerSN & se.nEventNum.ToString, lastStr)
+        Dim strCachedRow As String = ""
+        Return m_cachedSystemTableRow.TryGetValue(se.strChargerSN & se.nEventNum.ToString, strCachedRow)
     End Function
 
 
@@ -1357,8 +1357,8 @@ Public Class QuiQClubDataBase
     ''' cache.
     ''' </summary>
     Public Function IsChargeEventDuplicateCached(ByVal ce As ChargeEventStruct) As Boolean
-        Dim lastStr As String = ""
-        Return m_cachedChargeTableRow.TryGetValue(ce.strChargerSN & ce.nEventNum.ToString, lastStr)
+        Dim strCachedRow As String = ""
+        Return m_cachedChargeTableRow.TryGetValue(ce.strChargerSN & ce.nEventNum.ToString, strCachedRow)
     End Function
 
     Public Function IsProgramEventDuplicate(ByVal pe As ProgramEventStruct) As Boolean
@@ -1395,8 +1395,8 @@ Public Class QuiQClubDataBase
     ''' number.
     ''' </summary>
     Public Function IsProgramEventDuplicateCached(ByVal pe As ProgramEventStruct) As Boolean
-        Dim lastStr As String = ""
-        Return m_cachedProgramTableRow.TryGetValue(pe.strChargerSN & pe.nProgEventNum.ToString, lastStr)
+        Dim strCachedRow As String = ""
+        Return m_cachedProgramTableRow.TryGetValue(pe.strChargerSN & pe.nProgEventNum.ToString, strCachedRow)
     End Function
 
     Public Function AddChargeEvent(ByVal ce As ChargeEventStruct) As Boolean
