@@ -1269,7 +1269,7 @@ Public Class QuiQClubDataBase
 
         ' The query matches every stored column except DownloadTime and AppVer. An event uploaded
         ' at another time or by another application version is therefore still found.
-        Dim arrSE() As String = ReadAllRecords("SELECT * FROM " & m_systemEvents.TableName() & " WHERE ChargerSNSys='" & SqlText(se.strChargerSN) & "' AND EventNumberSys=" & se.nEventNum.ToString() & " AND TmStampSysDate=" & se.nDateStamp.ToString() & " AND TmStampSysTime=" & se.nTimeStamp.ToString() & " AND EventTypeSys=" & se.nEventType.ToString() & " AND ChgEventNumberSys=" & se.nChgEventNum.ToString() & " AND AlgID=" & se.nAlgID.ToString() & " AND AlgVersion=" & se.nAlgVer.ToString() & " AND BattCode='" & SqlText(strBattCode.ToString()) & "'")
+        Dim arrSE() As String = ReadAllRecords("SELECT * FROM " & m_systemEvents.TableName() & " WHERE ChargerSNSys='" & SqlText(se.strChargerSN) & "' AND EventNumberSys=" & se.nEventNum.ToString() & " AND TmStampSysDate=" & se.nDateStamp.ToString() & " AND TmStampSysTime=" & se.nTimeStamp.ToString() & " AND EventTypeSys=" & se.nEventType.ToString() & " AND ChgEventNumberSys=" & se.nChgEventNum.ToString() & " AND AlgID=" & se.nAlgID.ToString() & " AND AlgVersion=" & se.nAlgVer.ToString() & " AND BattCode='" & SqlText(strBattCode) & "'")
 
         Dim sysEvent As New SystemEventStruct
 
