@@ -57,8 +57,8 @@ Public Class DataBaseTableConfiguration
     Public Function GetTypes() As String
         Dim types As String = ""
 
-        For Each strName As String In m_columnTypes
-            types &= strName & ","
+        For Each strType As String In m_columnTypes
+            types &= strType & ","
         Next
 
         Return types.Substring(0, types.Length - 1)
