@@ -68,13 +68,13 @@ Public Class frmDeltaQDBDownload
     ''' none are checked.
     ''' </summary>
     Public Function GetCheckedSN() As String
-        Dim numOfChkItems As Integer
+        Dim nCheckedIndex As Integer
         Dim kk As Integer
         Dim sns As String = ""
 
         For kk = 0 To CheckedListBox1.CheckedIndices.Count - 1
-            numOfChkItems = CheckedListBox1.CheckedIndices(kk)
-            sns = sns & CStr(CheckedListBox1.Items(numOfChkItems)) & ","
+            nCheckedIndex = CheckedListBox1.CheckedIndices(kk)
+            sns = sns & CStr(CheckedListBox1.Items(nCheckedIndex)) & ","
         Next
 
         Return sns
