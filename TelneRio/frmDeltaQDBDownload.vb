@@ -83,9 +83,7 @@ Public Class frmDeltaQDBDownload
     Private Function GetHostname() As String
 
         Dim hostname As String = Net.Dns.GetHostName
-        Dim dataBaseName As String = Environment.UserDomainName() & "_" & hostname
-
-        Return (dataBaseName)
+        Return Environment.UserDomainName() & "_" & hostname
 
     End Function
 
