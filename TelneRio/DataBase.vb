@@ -327,11 +327,9 @@ Public Class DataBase
         ' The time uses dots, not colons. This matches the exact pattern AddColumnParameter
         ' tries first.
         Dim strTimeFormat As String = "{0:D4}-{1:D2}-{2:D2} {3:D2}.{4:D2}.{5:D2}"
-        Dim strTimeDate As String
-        strTimeDate = String.Format(strTimeFormat, _
-                                    dt.Year, dt.Month, dt.Day, _
-                                    dt.Hour, dt.Minute, dt.Second)
-        Return strTimeDate
+        Return String.Format(strTimeFormat, _
+                             dt.Year, dt.Month, dt.Day, _
+                             dt.Hour, dt.Minute, dt.Second)
     End Function
 
     Private Function ConvertCsvTimestamp(ByRef csvTimeStamp As String) As String
@@ -341,7 +339,6 @@ Public Class DataBase
         Dim hour As Integer
         Dim minute As Integer
         Dim second As Integer
-        Dim strConverted As String
 
         ' Expects 24 characters: a 3-letter day, space, 3-letter month, space, 2-digit day,
         ' space, HH:mm:ss, space and a 4-digit year. Any other length is returned unchanged.
@@ -389,10 +386,9 @@ Public Class DataBase
         End Select
 
         Dim strTimeFormat As String = "{0:D4}-{1:D2}-{2:D2} {3:D2}.{4:D2}.{5:D2}"
-        strConverted = String.Format(strTimeFormat, _
-                                    year, month, day, _
-                                    hour, minute, second)
-        Return strConverted
+        Return String.Format(strTimeFormat, _
+                             year, month, day, _
+                             hour, minute, second)
     End Function
 
     ''' <summary>
