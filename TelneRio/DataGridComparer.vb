@@ -135,7 +135,7 @@ Public Class DataGridComparer
 
 
             ' A newly clicked column always starts descending.
-            Dim cd As SortColDefn = New SortColDefn(CType(colToSort, Integer), SortOrder.Descending)
+            Dim cd As SortColDefn = New SortColDefn(colToSort, SortOrder.Descending)
 
 
             If keepSamePriority Then

@@ -420,7 +420,7 @@ Public Class QCGridAllView
         If (order = SortOrder.Descending) Then
             For I As Integer = allObjRows.Count - 1 To 0 Step -1
                 Try
-                    Me.Rows.Add(CType(allObjRows(I), Object()))
+                    Me.Rows.Add(allObjRows(I))
                     ' IsNot compares references, not text. System rows hold the literal "-" in
                     ' this column and charge rows hold a newly formatted amount, so this tells
                     ' the two kinds apart only while CreateSystemRow keeps storing that
@@ -465,7 +465,7 @@ Public Class QCGridAllView
         Else
             For I As Integer = 0 To allObjRows.Count - 1
                 Try
-                    Me.Rows.Add(CType(allObjRows(I), Object()))
+                    Me.Rows.Add(allObjRows(I))
                     If (allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_CHARGE_AH)) IsNot "-") Then
                         aChgEvent.strChargerSN = CStr(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_CHRG_SN)))
                         aChgEvent.nEventNum = CInt(allObjRows(I)(CInt(EnAllEventHeaderName.HDCOL_EVENT_NUM)))

@@ -176,7 +176,7 @@ Public Class QProgGridView
             If nID = 0 AndAlso nVer = 0 Then
                 strRet = "-"
             Else
-                strRet = String.Format("{0:D}-v{1:D1}.{2:D2}", nID, CInt(nVer \ 256), CInt(nVer And &HFF))
+                strRet = String.Format("{0:D}-v{1:D1}.{2:D2}", nID, nVer \ 256, nVer And &HFF)
             End If
         Catch ex As Exception
             Trace.WriteLine(ex.Message)
