@@ -111,7 +111,7 @@ Public Class QCGridAllView
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect
             .MultiSelect = False
             .Dock = DockStyle.Fill
-            .Columns(CInt(EnAllEventHeaderName.HDCOL_CHRG_SN)).Width = 170
+            .Columns(CInt(EnAllEventHeaderName.HDCOL_CHRG_SN)).Width = CWIDTH_SERIALNUM
         End With
     End Sub
 
@@ -500,9 +500,8 @@ Public Class QCGridAllView
                 End Try
             Next
         End If
-        ' Index 33 is HDCOL_TOT_EXCEP_THERMCUTBACK in EnAllEventHeaderName, so reordering the
-        ' enum changes which column is hidden. It is hidden again after every rebuild.
-        Me.Columns(33).Visible = False
+        ' The thermal cutback total column is hidden again after every rebuild.
+        Me.Columns(CInt(EnAllEventHeaderName.HDCOL_TOT_EXCEP_THERMCUTBACK)).Visible = False
         Me.Refresh()
         Me.Enabled = True
         Return

@@ -88,7 +88,7 @@ Public Class QCSystemGridView : Inherits SortedDataGridView
             .MultiSelect = False
             .Dock = DockStyle.Fill
 
-            .Columns(CInt(EnSystemEventHeaderName.HDSYS_CHRG_SN)).Width = 170
+            .Columns(CInt(EnSystemEventHeaderName.HDSYS_CHRG_SN)).Width = CWIDTH_SERIALNUM
         End With
     End Sub
 
