@@ -156,10 +156,10 @@ Public Class QProgGridView
         newRow.SetValue(progEvent.nChargeDurationSec, EnProgEventHeaderName.HDCOL_CHGDURATION)
         newRow.SetValue(progEvent.nAlgState, EnProgEventHeaderName.HDCOL_ALGSTATE)
         ' The code is shown as four-digit hex and decimal: 300 gives "0x012C (300)".
-        Dim progEventStr As String = String.Format("0x{0:X4} ({0:D})", progEvent.nProgEventCode)
-        newRow.SetValue(progEventStr, EnProgEventHeaderName.HDCOL_PROGEVENTCODE)
-        Dim progEventCode As String = GetProgEventString(progEvent.nProgEventCode)
-        newRow.SetValue(progEventCode, EnProgEventHeaderName.HDCOL_PROGEVENTSTR)
+        Dim progEventCode As String = String.Format("0x{0:X4} ({0:D})", progEvent.nProgEventCode)
+        newRow.SetValue(progEventCode, EnProgEventHeaderName.HDCOL_PROGEVENTCODE)
+        Dim progEventStr As String = GetProgEventString(progEvent.nProgEventCode)
+        newRow.SetValue(progEventStr, EnProgEventHeaderName.HDCOL_PROGEVENTSTR)
         newRow.SetValue(progEvent.nCounter, EnProgEventHeaderName.HDCOL_COUNTER)
 
         Return newRow
