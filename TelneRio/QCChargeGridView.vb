@@ -319,7 +319,7 @@ Public Class QCChargeGridView : Inherits SortedDataGridView
     Protected Overrides Sub OnColumnHeaderMouseClick(ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
         Cursor = Cursors.WaitCursor
 
-        Dim newSortOrder =
+        Dim currSortOrder =
             Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection
         ' Without Ctrl the clicked column alone sorts; with Ctrl it joins up to three.
         If (Control.ModifierKeys And Keys.Control) <> Keys.Control Then
@@ -331,7 +331,7 @@ Public Class QCChargeGridView : Inherits SortedDataGridView
             _columnSorter.SetSortColumns(3)
         End If
         ' Toggles: Ascending becomes Descending; None or Descending becomes Ascending.
-        If newSortOrder = SortOrder.Ascending Then
+        If currSortOrder = SortOrder.Ascending Then
             Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection =
                 SortOrder.Descending
         Else

@@ -242,7 +242,7 @@ Public Class QCSystemGridView : Inherits SortedDataGridView
 
         ' Determine whether the column is the same as the last and set the sort
         ' order accordingly.
-        Dim newSortOrder =
+        Dim currSortOrder =
             Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection
         'Clear the old arrows
         If (Control.ModifierKeys And Keys.Control) <> Keys.Control Then
@@ -254,8 +254,8 @@ Public Class QCSystemGridView : Inherits SortedDataGridView
             _columnSorter.SetSortColumns(3)
         End If
         ' Toggles: Ascending becomes Descending; None or Descending becomes Ascending.
-        If newSortOrder = SortOrder.Ascending AndAlso
-            newSortOrder <> SortOrder.None Then
+        If currSortOrder = SortOrder.Ascending AndAlso
+            currSortOrder <> SortOrder.None Then
             Columns(e.ColumnIndex).HeaderCell.SortGlyphDirection =
                 SortOrder.Descending
         Else
