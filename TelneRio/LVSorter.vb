@@ -198,10 +198,10 @@ Public Class LVSorter
     End Property
     Function GetDateTime(ByVal strTime As String) As DateTime
         Dim pTime As New DateTime
-        Dim IsTrue As Boolean
-        IsTrue = QuiQClubDataBase.ExtractTime(pTime, strTime)
+        Dim bExtracted As Boolean
+        bExtracted = QuiQClubDataBase.ExtractTime(pTime, strTime)
         ' Text that ExtractTime cannot read becomes 1 Jan 2001, so it sorts as the oldest time.
-        If Not IsTrue Then 'set it to an early date
+        If Not bExtracted Then 'set it to an early date
             pTime = New DateTime(2001, 1, 1)
         End If
         Return pTime
@@ -325,8 +325,8 @@ Public Class LVSorter
             ' the "v", or the whole text if none: "V2" gives position 1, length 2, keeping the 1
             ' char "2".
             Dim intVersionFound As Integer = InStr(strVer(0).ToLower(), "v")
-            Dim iLegnth As Integer = strVer(0).Length()
-            strTemp = Microsoft.VisualBasic.Strings.Right(strVer(0).ToLower(), iLegnth - intVersionFound)
+            Dim iLength As Integer = strVer(0).Length()
+            strTemp = Microsoft.VisualBasic.Strings.Right(strVer(0).ToLower(), iLength - intVersionFound)
             nVerMaj = Convert.ToInt32(strTemp)
             nVerMin = Convert.ToInt32(strVer(1))
         Catch ex As Exception
