@@ -232,16 +232,16 @@ Public Class DataGridComparer
     Public ReadOnly Property SortOrderDescription() As List(Of SortOrderDescStruct)
         Get
 
-            Dim strNames As List(Of SortOrderDescStruct) = New List(Of SortOrderDescStruct)
+            Dim listSortOrder As List(Of SortOrderDescStruct) = New List(Of SortOrderDescStruct)
             Dim cd As SortColDefn
             For Each cd In _sortedColumns
-                Dim strData As New SortOrderDescStruct
-                strData.strName = _grid.Columns(cd.colNum).HeaderText
-                strData.nIndex = cd.colNum
-                strData.bAscending = cd.ascending
-                strNames.Add(strData)
+                Dim sortOrderDesc As New SortOrderDescStruct
+                sortOrderDesc.strName = _grid.Columns(cd.colNum).HeaderText
+                sortOrderDesc.nIndex = cd.colNum
+                sortOrderDesc.bAscending = cd.ascending
+                listSortOrder.Add(sortOrderDesc)
             Next
-            Return strNames
+            Return listSortOrder
 
         End Get
 

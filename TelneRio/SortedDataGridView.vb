@@ -227,10 +227,10 @@ Imports TorvaNo.Communications
     ''' </summary>
     Public ReadOnly Property SortOrderDescription() As List(Of DataGridComparer.SortOrderDescStruct)
         Get
-            Dim listTemp As List(Of DataGridComparer.SortOrderDescStruct) = _columnSorter.SortOrderDescription
+            Dim listSortOrder As List(Of DataGridComparer.SortOrderDescStruct) = _columnSorter.SortOrderDescription
             Dim strBuilder As System.Text.StringBuilder = New Text.StringBuilder("Sorted by ")
 
-            For Each tm As DataGridComparer.SortOrderDescStruct In listTemp
+            For Each tm As DataGridComparer.SortOrderDescStruct In listSortOrder
                 strBuilder.Append(tm.strName)
                 strBuilder.Append(If(tm.bAscending, " ASC, ", " DESC, "))
             Next
