@@ -505,7 +505,6 @@ Public Class DataGridComparer
         Return sortMethod
     End Function
     Private Function GetAlgTotNum(ByVal strAlg As String) As Integer
-        Dim nNum As Integer = 0
         Dim nMainVer As Integer
         Dim nMinorV1 As Integer
         Dim nMinorV2 As Integer
@@ -541,9 +540,7 @@ Public Class DataGridComparer
         ' Packs the parts in base 256, so "3-v2.5" gives 5 + 2*256 + 3*65536 = 197125. The
         ' ordering holds only while each minor part is below 256, and a main part above 32767 no
         ' longer fits in an Integer.
-        nNum = nMinorV2 + nMinorV1 * 256 + nMainVer * 256 * 256
-
-        Return nNum
+        Return nMinorV2 + nMinorV1 * 256 + nMainVer * 256 * 256
     End Function
 
     ''' <summary>

@@ -55,17 +55,13 @@ Public MustInherit Class GridSort
     ''' <returns>less than 0 if x is less than y, 0 if x equals y, greater than 0 if x is greater than y</returns>
     ''' <remarks>This routine sets up the variables for the CompareItems routine</remarks>
     Public Overridable Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-        Dim result As Integer = 0
-
         ' Both objects must be DataGridViewRow, and nColumnToSort must be a valid cell index
         ' in each row; anything else throws here.
         Dim xItem As Object = CType(x, DataGridViewRow).Cells(nColumnToSort).Value
         Dim yItem As Object = CType(y, DataGridViewRow).Cells(nColumnToSort).Value
 
         ' get the overall result
-        result = CompareItems(xItem, yItem)
-
-        Return result
+        Return CompareItems(xItem, yItem)
     End Function
 
 
@@ -158,7 +154,6 @@ Public MustInherit Class GridSort
     ''' Text with no "-" gives 0, and any parts after the second "-" are ignored.
     ''' </summary>
     Protected Overridable Function GetAlgTotNum(ByVal strAlg As String) As Integer
-        Dim intAlgNum As Integer = 0
         Dim arrStrAlg As String() = Split(strAlg, "-")
         If arrStrAlg.GetUpperBound(0) < 1 Then
             Return 0
@@ -190,9 +185,7 @@ Public MustInherit Class GridSort
 
         ' The order only holds while sub-version and version stay below 256; 1.256 packs the
         ' same as 2.0. The type must stay below 32768 for the result to fit in Integer.
-        intAlgNum = intSubVers + 256 * intVers + 65536 * intAlgType
-
-        Return intAlgNum
+        Return intSubVers + 256 * intVers + 65536 * intAlgType
     End Function
 
 

@@ -332,10 +332,8 @@ Public Class LVSorter
         Catch ex As Exception
 
         End Try
-        Dim nReturn As Integer = 0
         'And then algorithm value
-        nReturn = nVerMin + (256 * nVerMaj) + (65536 * nAlg)
-        Return nReturn
+        Return nVerMin + (256 * nVerMaj) + (65536 * nAlg)
 
     End Function
     ' Specify the column to be sorted

@@ -93,8 +93,7 @@ Public Class QCGridAllView
 
     Public Overrides Sub SetupDataGridView()
         Me.ColumnCount = NumBothEventColumns
-        Dim dgvCellStyle As DataGridViewCellStyle = Me.ColumnHeadersDefaultCellStyle
-        With dgvCellStyle
+        With Me.ColumnHeadersDefaultCellStyle
             .BackColor = Color.DarkOrange
             .ForeColor = Color.White
             .Font = New Font(Me.Font, FontStyle.Bold)

@@ -189,8 +189,7 @@ Public Class QProgGridView
         Dim sts As StatusStrings = StatusStrings.GetSingleton()
         ' CType does not check that the code is a defined ProgEvents member, so unknown codes
         ' reach the lookup as they are.
-        Dim strEvent As String = sts.GetProgEventString(CType(nProgEventCode, QuiqCharger.ProgEvents))
-        Return strEvent
+        Return sts.GetProgEventString(CType(nProgEventCode, QuiqCharger.ProgEvents))
     End Function
 
 End Class
