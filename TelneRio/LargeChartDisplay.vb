@@ -214,7 +214,7 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
         ChartAreas(xChartTag).AxisY.Title = strAxisLabel
 
         ' interval between hours marked on x-axis
-        Dim xAxisInterval As Integer = CInt(xTimeLength / 8.0)
+        Dim xAxisInterval As Integer = CInt(xTimeLength / FIXED_MAX_X)
         ChartAreas(xChartTag).AxisX.MajorGrid.LineColor = Color.Black
         ChartAreas(xChartTag).AxisX.MajorGrid.IntervalOffset = 0.0
         ' Grid and tick intervals are in axis units (0..8, 0..10), not in seconds, volts or
@@ -276,8 +276,8 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
         Next
 
         ' the y-axis labels show both the voltage and the current scale
-        Dim yAxisInterval As Double = yVoltageLength / 10.0
-        Dim currInterval As Double = yCurrentLength / 10.0
+        Dim yAxisInterval As Double = yVoltageLength / FIXED_MAX_Y
+        Dim currInterval As Double = yCurrentLength / FIXED_MAX_Y
 
         ' The loop is inclusive, giving 11 labels from 0 to FIXED_MAX_Y.
         For i As Integer = 0 To FIXED_MAX_Y
