@@ -187,15 +187,15 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
     End Sub
 
     Private Sub SetXYAxisLabels(ByVal xTimeLength As Integer, ByVal yVoltageLength As Integer, ByVal yCurrentLength As Integer, _
-                                ByVal xChartTag As String, ByVal bViewVoltage As Boolean, ByVal bViewCurrent As Boolean)
+                                ByVal chartTag As String, ByVal bViewVoltage As Boolean, ByVal bViewCurrent As Boolean)
 
         ' Set the minimum and maximum axis values and the interval and offset
-        ChartAreas(xChartTag).AxisX.Title = "Elapsed Time (hours:minutes)"
-        ChartAreas(xChartTag).AxisX.Minimum = 0
-        ChartAreas(xChartTag).AxisX.Maximum = FIXED_MAX_X
+        ChartAreas(chartTag).AxisX.Title = "Elapsed Time (hours:minutes)"
+        ChartAreas(chartTag).AxisX.Minimum = 0
+        ChartAreas(chartTag).AxisX.Maximum = FIXED_MAX_X
 
-        ChartAreas(xChartTag).AxisY.Minimum = 0
-        ChartAreas(xChartTag).AxisY.Maximum = FIXED_MAX_Y
+        ChartAreas(chartTag).AxisY.Minimum = 0
+        ChartAreas(chartTag).AxisY.Maximum = FIXED_MAX_Y
 
         ' add the label to the legend
         Dim strAxisLabel As String = ""
@@ -211,47 +211,47 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
             strAxisLabel += "Current"
         End If
 
-        ChartAreas(xChartTag).AxisY.Title = strAxisLabel
+        ChartAreas(chartTag).AxisY.Title = strAxisLabel
 
         ' interval between hours marked on x-axis
         Dim xAxisInterval As Integer = CInt(xTimeLength / FIXED_MAX_X)
-        ChartAreas(xChartTag).AxisX.MajorGrid.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisX.MajorGrid.IntervalOffset = 0.0
+        ChartAreas(chartTag).AxisX.MajorGrid.LineColor = Color.Black
+        ChartAreas(chartTag).AxisX.MajorGrid.IntervalOffset = 0.0
         ' Grid and tick intervals are in axis units (0..8, 0..10), not in seconds, volts or
         ' amps.
-        ChartAreas(xChartTag).AxisX.MajorGrid.Interval = 2.0
-        ChartAreas(xChartTag).AxisX.MajorGrid.Enabled = True
+        ChartAreas(chartTag).AxisX.MajorGrid.Interval = 2.0
+        ChartAreas(chartTag).AxisX.MajorGrid.Enabled = True
 
-        ChartAreas(xChartTag).AxisX.MajorTickMark.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisX.MajorTickMark.IntervalOffset = 0.0
-        ChartAreas(xChartTag).AxisX.MajorTickMark.Interval = 2.0
-        ChartAreas(xChartTag).AxisX.MajorTickMark.Enabled = True
+        ChartAreas(chartTag).AxisX.MajorTickMark.LineColor = Color.Black
+        ChartAreas(chartTag).AxisX.MajorTickMark.IntervalOffset = 0.0
+        ChartAreas(chartTag).AxisX.MajorTickMark.Interval = 2.0
+        ChartAreas(chartTag).AxisX.MajorTickMark.Enabled = True
 
-        ChartAreas(xChartTag).AxisX.MinorGrid.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisX.MinorGrid.IntervalOffset = 1.0
-        ChartAreas(xChartTag).AxisX.MinorGrid.Interval = 2.0
-        ChartAreas(xChartTag).AxisX.MinorGrid.Enabled = False
+        ChartAreas(chartTag).AxisX.MinorGrid.LineColor = Color.Black
+        ChartAreas(chartTag).AxisX.MinorGrid.IntervalOffset = 1.0
+        ChartAreas(chartTag).AxisX.MinorGrid.Interval = 2.0
+        ChartAreas(chartTag).AxisX.MinorGrid.Enabled = False
 
-        ChartAreas(xChartTag).AxisX.MinorTickMark.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisX.MinorTickMark.IntervalOffset = 1.0
-        ChartAreas(xChartTag).AxisX.MinorTickMark.Interval = 2.0
-        ChartAreas(xChartTag).AxisX.MinorTickMark.Enabled = True
+        ChartAreas(chartTag).AxisX.MinorTickMark.LineColor = Color.Black
+        ChartAreas(chartTag).AxisX.MinorTickMark.IntervalOffset = 1.0
+        ChartAreas(chartTag).AxisX.MinorTickMark.Interval = 2.0
+        ChartAreas(chartTag).AxisX.MinorTickMark.Enabled = True
 
         ' set the y-axis labels
-        ChartAreas(xChartTag).AxisY.MajorGrid.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisY.MajorGrid.IntervalOffset = 0.0
-        ChartAreas(xChartTag).AxisY.MajorGrid.Interval = 2.0
-        ChartAreas(xChartTag).AxisY.MajorGrid.Enabled = True
+        ChartAreas(chartTag).AxisY.MajorGrid.LineColor = Color.Black
+        ChartAreas(chartTag).AxisY.MajorGrid.IntervalOffset = 0.0
+        ChartAreas(chartTag).AxisY.MajorGrid.Interval = 2.0
+        ChartAreas(chartTag).AxisY.MajorGrid.Enabled = True
 
-        ChartAreas(xChartTag).AxisY.MajorTickMark.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisY.MajorTickMark.IntervalOffset = 0.0
-        ChartAreas(xChartTag).AxisY.MajorTickMark.Interval = 2.0
-        ChartAreas(xChartTag).AxisY.MajorTickMark.Enabled = True
+        ChartAreas(chartTag).AxisY.MajorTickMark.LineColor = Color.Black
+        ChartAreas(chartTag).AxisY.MajorTickMark.IntervalOffset = 0.0
+        ChartAreas(chartTag).AxisY.MajorTickMark.Interval = 2.0
+        ChartAreas(chartTag).AxisY.MajorTickMark.Enabled = True
 
-        ChartAreas(xChartTag).AxisY.MinorTickMark.LineColor = Color.Black
-        ChartAreas(xChartTag).AxisY.MinorTickMark.IntervalOffset = 1.0
-        ChartAreas(xChartTag).AxisY.MinorTickMark.Interval = 2.0
-        ChartAreas(xChartTag).AxisY.MinorTickMark.Enabled = True
+        ChartAreas(chartTag).AxisY.MinorTickMark.LineColor = Color.Black
+        ChartAreas(chartTag).AxisY.MinorTickMark.IntervalOffset = 1.0
+        ChartAreas(chartTag).AxisY.MinorTickMark.Interval = 2.0
+        ChartAreas(chartTag).AxisY.MinorTickMark.Enabled = True
 
         For i As Integer = 0 To FIXED_MAX_X
 
@@ -272,7 +272,7 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
             Dim minX As Double = i - 0.5
             Dim maxX As Double = CDbl(i) + 0.5
 
-            ChartAreas(xChartTag).AxisX.CustomLabels.Add(minX, maxX, strX)
+            ChartAreas(chartTag).AxisX.CustomLabels.Add(minX, maxX, strX)
         Next
 
         ' the y-axis labels show both the voltage and the current scale
@@ -302,7 +302,7 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
                 minEntries += strCurr + "A"
             End If
 
-            ChartAreas(xChartTag).AxisY.CustomLabels.Add(minY, maxY, minEntries)
+            ChartAreas(chartTag).AxisY.CustomLabels.Add(minY, maxY, minEntries)
         Next
 
     End Sub
