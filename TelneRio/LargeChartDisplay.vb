@@ -288,21 +288,21 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
             Dim minY As Double = i - 0.5
             Dim maxY As Double = CDbl(i) + 0.5
 
-            Dim minEntries As String = ""
+            Dim strLabel As String = ""
 
             If bViewVoltage Then
-                minEntries += strY + "V"
+                strLabel += strY + "V"
             End If
             If (bViewVoltage) Then
                 If bViewCurrent Then
-                    minEntries += ", "
+                    strLabel += ", "
                 End If
             End If
             If bViewCurrent Then
-                minEntries += strCurr + "A"
+                strLabel += strCurr + "A"
             End If
 
-            ChartAreas(chartTag).AxisY.CustomLabels.Add(minY, maxY, minEntries)
+            ChartAreas(chartTag).AxisY.CustomLabels.Add(minY, maxY, strLabel)
         Next
 
     End Sub
