@@ -276,13 +276,13 @@ Partial Public Class LargeChartDisplay : Inherits DataVisualization.Charting.Cha
         Next
 
         ' the y-axis labels show both the voltage and the current scale
-        Dim yAxisInterval As Double = yVoltageLength / FIXED_MAX_Y
+        Dim voltInterval As Double = yVoltageLength / FIXED_MAX_Y
         Dim currInterval As Double = yCurrentLength / FIXED_MAX_Y
 
         ' The loop is inclusive, giving 11 labels from 0 to FIXED_MAX_Y.
         For i As Integer = 0 To FIXED_MAX_Y
 
-            Dim strY As String = (i * yAxisInterval).ToString()
+            Dim strY As String = (i * voltInterval).ToString()
             Dim strCurr As String = (i * currInterval).ToString()
 
             Dim minY As Double = i - 0.5
