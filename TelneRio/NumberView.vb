@@ -144,7 +144,7 @@ Public Class NumberView
     End Sub
 
     Public Sub SetDisplay(ByVal entry As BinaryLogging.BinLogEntry, ByVal logType As BinaryLogging.BinLogEntryType)
-        Dim bVal As Boolean
+        Dim bStatusShown As Boolean
         Dim dValueToStore As Double = 0
 
         If Not IsNothing(entry) Then
@@ -172,7 +172,7 @@ Public Class NumberView
             End If
         End If
 
-        bVal = False
+        bStatusShown = False
         'Check for open or short on batttemp
         If (logType = BinaryLogging.BinLogEntryType.BatteryTemp) Then
             ' Scales to a whole count of 1/32 °C and wraps negatives into 16-bit form. For
@@ -189,10 +189,10 @@ Public Class NumberView
             ' These are compared against the language table text, so the sensor state depends on
             ' GetBatteryTempString returning exactly these table strings.
             If (strTemp = stringMapTables.GetString("TEMPSENS_ENLOW")) Then
-                bVal = True
+                bStatusShown = True
                 SetDispEnabled()
             ElseIf (strTemp = stringMapTables.GetString("TEMPSENS_ENHIGH")) Then
-                bVal = True
+                bStatusShown = True
                 SetDispOpen()
             Else
                 'Erase "new"
@@ -200,8 +200,9 @@ Public Class NumberView
             End If
         End If
 
-        ' bVal is True only while a status word is on display, which skips the numeric drawing.
-        If Not bVal Then
+        ' bStatusShown is True only while a status word is on display, which skips the numeric
+        ' drawing.
+        If Not bStatusShown Then
             'Check for amps, volts, temp, amphours
             If dValueToStore < 0 Then
                 Me.ledSign.SetNegative()
