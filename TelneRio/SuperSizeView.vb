@@ -153,7 +153,7 @@ Public Class SuperSizeView
         chart.Height = CInt(resizeRect.Height)
     End Sub
 
-    Private Function SetInitRectangle(ByRef chart As Windows.Forms.DataVisualization.Charting.Chart) As RectangleF
+    Private Function GetScaleRectangle(ByRef chart As Windows.Forms.DataVisualization.Charting.Chart) As RectangleF
         Dim displayRect As RectangleF = chart.Bounds
         Dim scaleRect As New RectangleF(displayRect.Left / Me.Size.Width, _
                                         displayRect.Top / Me.Size.Height, _
@@ -205,8 +205,8 @@ Public Class SuperSizeView
     ''' to 1200.
     ''' </summary>
     Private Sub InitChart()
-        m_dBigRectF = SetInitRectangle((largeChart))
-        m_dSmallRectF = SetInitRectangle((footerChart))
+        m_dBigRectF = GetScaleRectangle((largeChart))
+        m_dSmallRectF = GetScaleRectangle((footerChart))
 
         Dim strTitle As String = String.Format("Voltage and Current for {0}", _
                                                m_strSN)
