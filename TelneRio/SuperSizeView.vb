@@ -155,12 +155,10 @@ Public Class SuperSizeView
 
     Private Function GetScaleRectangle(ByRef chart As Windows.Forms.DataVisualization.Charting.Chart) As RectangleF
         Dim displayRect As RectangleF = chart.Bounds
-        Dim scaleRect As New RectangleF(displayRect.Left / Me.Size.Width, _
-                                        displayRect.Top / Me.Size.Height, _
-                                        displayRect.Width / Me.Size.Width, _
-                                        displayRect.Height / Me.Size.Height)
-
-        Return scaleRect
+        Return New RectangleF(displayRect.Left / Me.Size.Width, _
+                              displayRect.Top / Me.Size.Height, _
+                              displayRect.Width / Me.Size.Width, _
+                              displayRect.Height / Me.Size.Height)
     End Function
 
     ''' <summary>
