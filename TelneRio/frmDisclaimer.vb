@@ -38,22 +38,22 @@ Public Class frmDisclaimer
         Dim keyHKLM As RegistryKey = Registry.LocalMachine
         Dim appSubKey As String = ""
         Dim name As String = ""
-        Dim paramType As String = ""
-        Dim bKey As String = ""
+        Dim autoUploadName As String = ""
+        Dim sAutoUpload As String = ""
         Dim regKey As RegistryKey
         Dim sDisclaimer As String
 
         appSubKey = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
         ' Only the flag for the current operator type changes; the other keeps its value.
         If PassEncryption.OperatorType = PassEncryption.StartupMode.User Then
-            paramType = "UserAutoUpload"
+            autoUploadName = "UserAutoUpload"
         Else
-            paramType = "TechAutoUpload"
+            autoUploadName = "TechAutoUpload"
         End If
-        bKey = "False"
+        sAutoUpload = "False"
 
         regKey = keyHKLM.OpenSubKey(appSubKey, True)
-        regKey.SetValue(paramType, bKey)
+        regKey.SetValue(autoUploadName, sAutoUpload)
         regKey.Close()
 
         ' This is made up; can be anything.    
