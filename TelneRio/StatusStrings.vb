@@ -190,9 +190,9 @@ Public Class StatusStrings
     Public Function GetHWInfo(ByVal nVal As Integer) As String
         ' Hardware type is the 5 bits starting at bit 7 (0 to 31), e.g. nVal 1280: 1280 >> 7 = 10,
         ' And 31 = 10. Codes with no Case fall through to "UNKNOWN HW".
-        Dim result As Integer = (nVal >> 7) And &H1F
+        Dim nHWType As Integer = (nVal >> 7) And &H1F
 
-        Select Case result
+        Select Case nHWType
             Case 0 To 3
                 Return "Test Jig"
             Case 4
