@@ -129,7 +129,7 @@ Partial Public Class UploadCharger
     ''' <remarks>
     ''' Call routine that performs initialization.
     ''' </remarks>
-    Private Sub DownloadCharger_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub UploadCharger_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Init assigns edtSelect.Text, which raises TextChanged. The file can therefore be read
         ' once before Init's own ReadInData call.
         Init()
