@@ -1342,7 +1342,7 @@ Partial Public Class UploadCharger
         ' first charge entry with a larger nEventNum. If neither is found it is appended. For
         ' example, with system entries carrying chargeIDs 5 and 7, charge 6 lands between them.
         Dim bRet As Boolean                        ' true if insert is successful
-        Dim IIgnore As Integer = 0                 ' beginning location of index
+        Dim nIgnore As Integer = 0                 ' beginning location of index
         Dim ex As Exception                        ' exception thrown for error
 
         ' check for a new battery event.  If there was a new battery event the last event time time will be the next to the last
@@ -1357,7 +1357,7 @@ Partial Public Class UploadCharger
                 ' however when looking at subsequent system events, we want
                 ' to start at the beginning and look at system events
                 ' prior to the insertion of a new battery.
-                IIgnore = j
+                nIgnore = j
 
                 ' GET OUT as soon as we get the first one because we
                 ' don't care about what comes after it
@@ -1382,7 +1382,7 @@ Partial Public Class UploadCharger
         Try
 
             '' go through each item from 1st element to insert item after
-            For i As Integer = IIgnore To (oeOneDate.ls.Count - 1) Step 1
+            For i As Integer = nIgnore To (oeOneDate.ls.Count - 1) Step 1
 
                 ' compare to see if we have a system or charge event
                 If (oeOneDate.ls(i).typEvent = QuiQClubDataBase.QuiQClubRecordType.System) Then
