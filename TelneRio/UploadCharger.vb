@@ -1101,26 +1101,26 @@ Partial Public Class UploadCharger
         End If
 
         Dim pairedListTemp As New QCGridAllView.PairedListings    ' list of paired listings for given day
-        Dim ey As List(Of UploadCharger.IndexPair)                       ' list of events sorted by event number
-        Dim itp As UploadCharger.IndexPair                               ' temp object to hold pairs used by eyq list
+        Dim listPairs As List(Of UploadCharger.IndexPair)                ' list of events sorted by event number
+        Dim itp As UploadCharger.IndexPair                               ' temp object to hold pairs used by listPairs
         Dim ex As Exception                                         ' exception thrown for error
 
         Try
 
             '' lets go through and sort that which has the time stamps incorrect
             '' now reorder based upon increasing order for the system events
-            ey = New List(Of UploadCharger.IndexPair)
+            listPairs = New List(Of UploadCharger.IndexPair)
 
             '' pair up the index number from the event number, along with the event number
             For i As Integer = 0 To (pairedList.system.Count - 1) Step 1
                 ' Pairs each position with its event number, so sorting the pairs gives the order
                 ' in which to copy events.
                 itp = New UploadCharger.IndexPair(i, pairedList.system.Item(i).nEventNum)
-                ey.Add(itp)
+                listPairs.Add(itp)
             Next
 
             '' now resort based upon system events
-            ey.Sort()
+            listPairs.Sort()
 
             '' now populate a passing array that first is listed by the time stamps
             '' - do it in a temporary array
@@ -1135,7 +1135,7 @@ Partial Public Class UploadCharger
                 ' a different it is in order because the index is more
                 ' important since we sort based on data contained in the
                 ' system event.
-                itp = ey.Item(i)
+                itp = listPairs.Item(i)
                 ' nIdx points back into the unsorted list. For example, event numbers 9, 3, 5 at
                 ' positions 0, 1, 2 sort to positions 1, 2, 0.
                 pairedListTemp.system.Add(pairedList.system(itp.nIdx))
@@ -1189,25 +1189,25 @@ Partial Public Class UploadCharger
         End If
 
         Dim pairedListTemp As New QCGridAllView.PairedListings    ' list of paired listings for given day
-        Dim ey As List(Of UploadCharger.IndexPair)                     ' list of events sorted by event number
-        Dim itp As UploadCharger.IndexPair                             ' temp object to hold pairs used by eyq list
+        Dim listPairs As List(Of UploadCharger.IndexPair)              ' list of events sorted by event number
+        Dim itp As UploadCharger.IndexPair                             ' temp object to hold pairs used by listPairs
         Dim ex As Exception                                       ' exception thrown for error
 
         Try
 
             '' lets go through and sort that which has the time stamps incorrect
             '' now reorder based upon increasing order for the charge events
-            ey = New List(Of UploadCharger.IndexPair)
+            listPairs = New List(Of UploadCharger.IndexPair)
 
             '' pair up the index number from the event number, along with the event number
             For i As Integer = 0 To (pairedList.charge.Count - 1) Step 1
                 ' Same scheme as SortSystem, keyed on the charge event number.
                 itp = New UploadCharger.IndexPair(i, pairedList.charge.Item(i).nEventNum)
-                ey.Add(itp)
+                listPairs.Add(itp)
             Next
 
             '' now resort based upon charge events
-            ey.Sort()
+            listPairs.Sort()
 
             '' now populate a passing array that first is listed by the time stamps
             '' - do it in a temporary array
@@ -1217,7 +1217,7 @@ Partial Public Class UploadCharger
 
             '' go through each charge event
             For i As Integer = 0 To (pairedList.charge.Count - 1) Step 1
-                itp = ey.Item(i)
+                itp = listPairs.Item(i)
                 pairedListTemp.charge.Add(pairedList.charge(itp.nIdx))
             Next
 
