@@ -1502,7 +1502,7 @@ Partial Public Class UploadCharger
     Private Function OrganizeByDate(ByVal strSN As String,
                                     ByRef dictList As SortedDictionary(Of DateTime, QCGridAllView.PairedListings),
                                     ByRef listSystemEvents As List(Of QuiQClubDataBase.SystemEventStruct)) As Boolean
-        Dim temp As New QCGridAllView.PairedListings
+        Dim pairedList As New QCGridAllView.PairedListings
         Dim dt As New DateTime()                           ' date objecct to parse time
         Dim sysEvent As QuiQClubDataBase.SystemEventStruct ' used to temp store system events as we go through the loop
 
@@ -1525,7 +1525,7 @@ Partial Public Class UploadCharger
                 ' the time portion of the time to have the date
                 '   *the reasoning behind this is comparing it with
                 '    other entries 
-                If (dictList.TryGetValue(dt, temp) = False) Then
+                If (dictList.TryGetValue(dt, pairedList) = False) Then
                     '' if we don't find it, then create a new entry on the
                     ' list of times
                     '
@@ -1533,30 +1533,30 @@ Partial Public Class UploadCharger
                     ' do not create a listing for it - the system event
                     ' is in the front of each of the lists for each
                     ' date.  
-                    temp = New QCGridAllView.PairedListings
+                    pairedList = New QCGridAllView.PairedListings
                     ' A new day entry always starts with this event. The system pass runs first,
                     ' so system events are added ahead of any charge events for that day.
-                    temp.system = New List(Of QuiQClubDataBase.SystemEventStruct)          ' add new array
-                    temp.system.Add(sysEvent)
-                    temp.dt = dt        ' save date representation
+                    pairedList.system = New List(Of QuiQClubDataBase.SystemEventStruct)          ' add new array
+                    pairedList.system.Add(sysEvent)
+                    pairedList.dt = dt        ' save date representation
 
                     ' push into the child array of systems
-                    dictList.Add(dt, temp)
+                    dictList.Add(dt, pairedList)
                 Else
                     ' we have already located the event and
                     ' know that the childSys array is already in place
                     ' check for null as a safeguard
-                    If (IsNothing(temp.system) OrElse _
-                        temp.system.Count < 1) Then
+                    If (IsNothing(pairedList.system) OrElse _
+                        pairedList.system.Count < 1) Then
                         ' An existing but empty list is replaced. The outcome is the same as
                         ' adding to it.
-                        temp.system = New List(Of QuiQClubDataBase.SystemEventStruct)
+                        pairedList.system = New List(Of QuiQClubDataBase.SystemEventStruct)
                     End If
 
                     '' if there is no summary event, then we are going to have
                     '' to create it at this point
-                    temp.system.Add(sysEvent)
-                    temp.dt = dt
+                    pairedList.system.Add(sysEvent)
+                    pairedList.dt = dt
 
                     '' whatever was picked up has changed
                     '' remove the old one and add the new one
@@ -1564,7 +1564,7 @@ Partial Public Class UploadCharger
                     dictList.Remove(dt)
                     ' The updated listing is stored back under the same key, so the dictionary
                     ' holds what was just added.
-                    dictList.Add(dt, temp)
+                    dictList.Add(dt, pairedList)
 
                 End If
             End If
@@ -1589,7 +1589,7 @@ Partial Public Class UploadCharger
     Private Function OrganizeByDate(ByVal strSN As String,
                                     ByRef dictList As SortedDictionary(Of DateTime, QCGridAllView.PairedListings),
                                     ByRef listChargeEvents As List(Of QuiQClubDataBase.ChargeEventStruct)) As Boolean
-        Dim temp As New QCGridAllView.PairedListings
+        Dim pairedList As New QCGridAllView.PairedListings
         Dim chgEvent As QuiQClubDataBase.ChargeEventStruct
         Dim dt As DateTime                                          ' date object to parse time
 
@@ -1606,7 +1606,7 @@ Partial Public Class UploadCharger
                 ' the time portion of the time to have the date
                 '   *the reasoning behind this is comparing it with
                 '    other entries 
-                If (dictList.TryGetValue(dt, temp) = False) Then
+                If (dictList.TryGetValue(dt, pairedList) = False) Then
                     '' if we don't find it, then create a new entry on the
                     ' list of times
                     '
@@ -1614,30 +1614,30 @@ Partial Public Class UploadCharger
                     ' do not create a listing for it - the system event
                     ' is in the front of each of the lists for each
                     ' date.
-                    temp = New QCGridAllView.PairedListings()
-                    ' Unlike the system overload, a new charge-only day leaves temp.dt unset.
-                    temp.charge = New List(Of QuiQClubDataBase.ChargeEventStruct)       ' create the array
-                    temp.charge.Add(chgEvent)
+                    pairedList = New QCGridAllView.PairedListings()
+                    ' Unlike the system overload, a new charge-only day leaves pairedList.dt unset.
+                    pairedList.charge = New List(Of QuiQClubDataBase.ChargeEventStruct)       ' create the array
+                    pairedList.charge.Add(chgEvent)
 
                     ' push into the child array of systems
-                    dictList.Add(dt, temp)
+                    dictList.Add(dt, pairedList)
                 Else
                     ' we have already located the event and
                     ' know that the childSys array is already in place
-                    If (IsNothing(temp.charge) OrElse _
-                        temp.charge.Count < 1) Then
-                        temp.charge = New List(Of QuiQClubDataBase.ChargeEventStruct)
+                    If (IsNothing(pairedList.charge) OrElse _
+                        pairedList.charge.Count < 1) Then
+                        pairedList.charge = New List(Of QuiQClubDataBase.ChargeEventStruct)
                     End If
 
                     '' insert into the list
-                    temp.charge.Add(chgEvent)
+                    pairedList.charge.Add(chgEvent)
 
                     '' whatever was picked up has changed
                     '' remove the old one and add the new one
                     '' - this is more efficient than Try Catching on an insert
                     dictList.Remove(dt)
                     ' The updated listing is written back under the same key.
-                    dictList.Add(dt, temp)
+                    dictList.Add(dt, pairedList)
 
                 End If
             End If
