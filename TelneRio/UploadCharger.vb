@@ -604,7 +604,7 @@ Partial Public Class UploadCharger
             Select Case (sysEvent.nEventType)
                 ' Only 0x41, 0x40 and 0x20 are encoded. Any other type leaves nSize and data at
                 ' their defaults and is still returned to the caller.
-                Case &H41S
+                Case TorvaNo.Communications.QuiqCharger.SystemEventType.NEW_BATT_DETECTED
 
                     ' (0x41) BATTERY InsertCharge
                     rawEvent.nSize = &H10S
@@ -968,7 +968,7 @@ Partial Public Class UploadCharger
 
                         '' if this is a new battery event, then determine if this
                         '' is the date that has the newest battery introduced
-                        If (sysEvent.nEventType = &H41S) Then
+                        If (sysEvent.nEventType = TorvaNo.Communications.QuiqCharger.SystemEventType.NEW_BATT_DETECTED) Then
                             ' we have found a new battery event
                             oeDate.bHasNewBatt = True
 
@@ -1278,7 +1278,7 @@ Partial Public Class UploadCharger
                 For i As Integer = 0 To (oeOneDate.ls.Count - 1) Step 1
                     oneEvent = oeOneDate.ls(i)
 
-                    If (oneEvent.system.nEventType = &H41S) Then
+                    If (oneEvent.system.nEventType = TorvaNo.Communications.QuiqCharger.SystemEventType.NEW_BATT_DETECTED) Then
                         nAddNewBatt = i
                     End If
                 Next
