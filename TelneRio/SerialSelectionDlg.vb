@@ -542,14 +542,14 @@ Public Class SerialSelectionDlg
 
     Private Sub PopulateLeftList(ByVal strFile As String)
         Dim db As QuiQClubDataBase = Nothing
-        Dim m_bgwLoadDB As New System.ComponentModel.BackgroundWorker
+        Dim bgwLoadDB As New System.ComponentModel.BackgroundWorker
 
         ' When the name is the open database, the existing m_db object is read instead of opening
         ' the same file through a second object.
         If strFile.ToLower.Trim = QuiQClubDataBase.GetFileName.ToLower.Trim Then
             db = m_db
         Else
-            db = New QuiQClubDataBase(strFile, m_bgwLoadDB)
+            db = New QuiQClubDataBase(strFile, bgwLoadDB)
         End If
 
         Try
