@@ -315,7 +315,6 @@ Public Class SerialSelectionDlg
     Private Overloads Function GetSelectedStrings(ByRef lvList As ListView) As List(Of String)
         Dim lstSelectedItems As New List(Of String)
         Try
-            Dim lstIndices As System.Windows.Forms.ListView.SelectedIndexCollection = lvList.SelectedIndices
             ' Indices come from the live selection and are read before the caller changes either
             ' list.
             For Each intCurrIndex As Integer In lvList.SelectedIndices
