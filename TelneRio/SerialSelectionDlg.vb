@@ -469,15 +469,13 @@ Public Class SerialSelectionDlg
         Dim strTime As String = TorvaNo.Utilities.CreateTimeString(dt)
         ' The name is built from the current time in the program folder, for example StartupPath &
         ' "\" & <time string> & ".csv".
-        Dim strCSVFileName As String = Application.StartupPath & "\" & strTime & "." & m_fileExtCSV
-        Return strCSVFileName
+        Return Application.StartupPath & "\" & strTime & "." & m_fileExtCSV
     End Function
 
     Private Function CreateDefaultDatabaseName() As String
         Dim dt As DateTime = DateTime.Now
         Dim strTime As String = TorvaNo.Utilities.CreateTimeString(dt)
-        Dim strDBFileName As String = Application.StartupPath & "\" & strTime & "." & m_fileExtDB
-        Return strDBFileName
+        Return Application.StartupPath & "\" & strTime & "." & m_fileExtDB
     End Function
 
     Private Sub SetFileSelection(ByVal type As DelImExType)
