@@ -491,7 +491,6 @@ Public Class BinaryLogging
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function CreateBinaryLogFileName(ByVal strSN As String, ByVal nEventNum As Integer) As String
-        Dim strFileName As String = ""
         ' This also sets the startTime field as a side effect.
         startTime = DateTime.Now
         Dim strFormat As String
@@ -499,11 +498,10 @@ Public Class BinaryLogging
         ' number is zero-padded to 6 digits.
         strFormat = "CHG({0})-{1:D6}-{2:D4}{3:D2}{4:D2}-{5:D2}{6:D2}{7:D2}.bin"
 
-        strFileName = String.Format(strFormat, _
+        Return String.Format(strFormat, _
                                 strSN, nEventNum, _
                                 startTime.Year, startTime.Month, startTime.Day, _
                                 startTime.Hour, startTime.Minute, startTime.Second)
-        Return strFileName
 
     End Function
     ''' <summary>
