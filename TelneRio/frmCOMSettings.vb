@@ -10,17 +10,17 @@ Public Class frmCOMSettings
     Private port As AbstractPort
 
     Private Function IsPortAvailable(ByVal ComPort As Int32) As Boolean
-        Dim S As String
-        Dim b As Boolean
+        Dim strPortName As String
+        Dim bFound As Boolean
 
-        b = False
-        For Each S In SerialPort.GetPortNames()
+        bFound = False
+        For Each strPortName In SerialPort.GetPortNames()
             ' Port 3 matches "COM3" exactly.
-            If S = "COM" & CStr(ComPort) Then
-                b = True
+            If strPortName = "COM" & CStr(ComPort) Then
+                bFound = True
             End If
         Next
-        Return b
+        Return bFound
 
     End Function
 
