@@ -53,11 +53,11 @@ Public Class frmCOMSettings
             Dim foundItem As Object = cmb.Items(findStringIndex)
 
             ' Retrieve the entire string from the ComboBox.
-            Dim foundObject As String = cmb.GetItemText(foundItem)
+            Dim foundText As String = cmb.GetItemText(foundItem)
 
             ' Create the string value of the characters from the new string that 
             ' were "added" (highlighted) by the autocompletion. 
-            Dim stringDiff As String = foundObject.Substring(txt.Length)
+            Dim stringDiff As String = foundText.Substring(txt.Length)
 
             ' Change the text to the found text and set the selectionStart to the position 
             ' after the text entered by the user to show the additional text as selected.
