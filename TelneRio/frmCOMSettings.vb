@@ -173,9 +173,9 @@ Public Class frmCOMSettings
         ' empty. A missing key falls back to the first item.
         cmbBaudrate.Text = ""
         If (params.TryGetValue("BAUDRATE", val)) Then
-            For Each A As String In cmbBaudrate.Items
-                If (val = A) Then
-                    cmbBaudrate.Text = A
+            For Each strBaudrate As String In cmbBaudrate.Items
+                If (val = strBaudrate) Then
+                    cmbBaudrate.Text = strBaudrate
                 End If
             Next
         Else
@@ -184,9 +184,9 @@ Public Class frmCOMSettings
 
         cmbParity.Text = ""
         If (params.TryGetValue("PARITY", val)) Then
-            For Each A As String In cmbParity.Items
-                If (val = UCase(A.Chars(0))) Then
-                    cmbParity.Text = A
+            For Each strParity As String In cmbParity.Items
+                If (val = UCase(strParity.Chars(0))) Then
+                    cmbParity.Text = strParity
                 End If
             Next
         Else
