@@ -103,10 +103,10 @@ Public Class frmSetDefaultAlg
         End If
 
         For Each strItem As String In listCharger.Items
-            Dim bAdded As Boolean = False
+            Dim bSelected As Boolean = False
             For Each strSelected As String In listCharger.SelectedItems
                 If strSelected = strItem Then
-                    bAdded = True
+                    bSelected = True
                     Exit For
                 End If
             Next
@@ -115,7 +115,7 @@ Public Class frmSetDefaultAlg
             ' with items A, B and C and B selected, uploading gives [B] and deleting gives [A, C].
             ' Matching is by string equality, so a duplicated name counts as selected if any copy
             ' of it is selected.
-            If bAdded = bCriterion Then
+            If bSelected = bCriterion Then
                 ' Entries are appended and the list is never cleared, so each extra call adds
                 ' items again.
                 m_remainingAlgorithms.Add(strItem)
