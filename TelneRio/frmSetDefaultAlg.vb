@@ -258,7 +258,7 @@ Public Class frmSetDefaultAlg
             Dim itemRowData(2) As String
             ' Sub item 0 holds the file name, which btnOK_Click reads back through
             ' FILENAME_COLUMN.
-            itemRowData(0) = algItem
+            itemRowData(FILENAME_COLUMN) = algItem
             itemRowData(1) = "0"
             itemRowData(2) = "0"
             item = New System.Windows.Forms.ListViewItem(itemRowData, -1, System.Drawing.Color.Empty, System.Drawing.Color.Empty, Nothing)
