@@ -280,7 +280,6 @@ Public Class frmSetDefaultAlg
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Dim universalIndex As Integer = 0
         ' Process the list of selected indices and compare to current checked indices. 
         Dim indexCollection As ListView.SelectedIndexCollection = Me.listViewAlgs.SelectedIndices
 
@@ -288,7 +287,6 @@ Public Class frmSetDefaultAlg
         ' result is still OK.
         If indexCollection.Count > 0 Then
             Dim selectedItem As ListViewItem = Me.listViewAlgs.Items(indexCollection.Item(0))
-            universalIndex = Me.listViewAlgs.Items(indexCollection.Item(0)).Index
             Me.SelectedAlgorithm = selectedItem.SubItems(FILENAME_COLUMN).Text
         End If
 
