@@ -1742,7 +1742,7 @@ Partial Public Class UploadCharger
         ' started here.
         Dim bgwrk As New System.ComponentModel.BackgroundWorker
         Dim db As QuiQClubDataBase = Nothing
-        Dim bIsCharger As Boolean
+        Dim bReadOK As Boolean
         Dim arrSN As List(Of String)
         Dim strSN As String
         Dim nIdx As Integer
@@ -1771,10 +1771,10 @@ Partial Public Class UploadCharger
 
 
             '' populate the serial number list
-            bIsCharger = False
+            bReadOK = False
             ' Every serial number stored in the file is returned. Entries containing "charger" in
             ' any case, and blank entries, are kept out of the combo box.
-            arrSN = db.ReadAllChargerSN(bIsCharger)
+            arrSN = db.ReadAllChargerSN(bReadOK)
             For i As Integer = 0 To (arrSN.Count - 1) Step 1
                 '' extract current serial number
                 strSN = arrSN.Item(i)
