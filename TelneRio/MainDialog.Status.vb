@@ -243,24 +243,24 @@ Partial Public Class MainDialog
         ' shown as corrupt software, and any report other than OK or corrupt is shown as a lost
         ' connection.
         If lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerLoading Then
-            pictBoxDownload.Image = m_iconList.Images(4)
+            pictBoxDownload.Image = m_iconList.Images(IconSelection.HourGlass)
             lbDownload.Text = "Loading..."
         ElseIf lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerCommunicating Then
-            pictBoxDownload.Image = m_iconList.Images(4)
+            pictBoxDownload.Image = m_iconList.Images(IconSelection.HourGlass)
             lbDownload.Text = "Receiving data from charger..."
         ElseIf rgbSAState = AlgMemReportType.AlgOK Then
             If lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerTethered Then
-                pictBoxDownload.Image = m_iconList.Images(1)
+                pictBoxDownload.Image = m_iconList.Images(IconSelection.HardStop)
                 lbDownload.Text = "Software Corrupt!  Reload software."
             Else
-                pictBoxDownload.Image = m_iconList.Images(0)
+                pictBoxDownload.Image = m_iconList.Images(IconSelection.CheckIt)
                 lbDownload.Text = "Software and Algorithms OK."
             End If
         ElseIf rgbSAState = AlgMemReportType.AlgMemCorrupt Then
-            pictBoxDownload.Image = m_iconList.Images(1)
+            pictBoxDownload.Image = m_iconList.Images(IconSelection.HardStop)
             lbDownload.Text = "Algorithm(s) Corrupt!  Remove and reload algorithm(s)."
         Else
-            pictBoxDownload.Image = m_iconList.Images(3)
+            pictBoxDownload.Image = m_iconList.Images(IconSelection.NoConnection)
             lbDownload.Text = "No Connection.  The serial connection appears to be disconnected."
         End If
     End Sub
