@@ -151,19 +151,18 @@ Partial Public Class MainDialog
 
         Dim tabAreaXPos As Integer = senderTabs.GetTabRect(0).X
         Dim tabAreaYPos As Integer = senderTabs.GetTabRect(0).Y
-        Dim tabTotalHeight As Integer = 0
+        Dim tabTotalWidth As Integer = 0
         Dim tabHeight As Integer = senderTabs.GetTabRect(0).Height
 
         For Each page As TabPage In senderTabs.TabPages
-            ' Despite its name, this adds up the widths of all tabs, which is the length of the
-            ' header strip.
-            tabTotalHeight += senderTabs.GetTabRect(senderTabs.TabPages.IndexOf(page)).Width
+            ' Adds up the widths of all tabs, which is the length of the header strip.
+            tabTotalWidth += senderTabs.GetTabRect(senderTabs.TabPages.IndexOf(page)).Width
         Next
 
         tabControlArea.Height = tabHeight + 2
         tabHeaderArea.X = tabAreaXPos
         tabHeaderArea.Y = tabAreaYPos
-        tabHeaderArea.Width = tabTotalHeight
+        tabHeaderArea.Width = tabTotalWidth
         tabHeaderArea.Height = tabHeight
 
         Dim tabRegion As New Region(tabControlArea)
@@ -219,16 +218,16 @@ Partial Public Class MainDialog
         tabHeaderArea = Me.ActiveChargeChargeTabContain.GetTabRect(0)
         Dim tabAreaXPos As Integer = tabHeaderArea.X
         Dim tabAreaYPos As Integer = tabHeaderArea.Y
-        Dim tabTotalHeight As Integer = 0
+        Dim tabTotalWidth As Integer = 0
 
         For Each page As TabPage In Me.ActiveChargeChargeTabContain.TabPages
-            tabTotalHeight += Me.ActiveChargeChargeTabContain.GetTabRect(Me.ActiveChargeChargeTabContain.TabPages.IndexOf(page)).Width
+            tabTotalWidth += Me.ActiveChargeChargeTabContain.GetTabRect(Me.ActiveChargeChargeTabContain.TabPages.IndexOf(page)).Width
         Next
 
         tabControlArea.Height = tabHeaderArea.Height
 
         'this puts the graphics area the width of all the tabs previous.
-        Dim NewZoneRect As RectangleF = New RectangleF(tabTotalHeight + 2, 0, Me.ActiveChargeChargeTabContain.Width - tabTotalHeight - 2, tabHeaderArea.Height)
+        Dim NewZoneRect As RectangleF = New RectangleF(tabTotalWidth + 2, 0, Me.ActiveChargeChargeTabContain.Width - tabTotalWidth - 2, tabHeaderArea.Height)
         Dim tabRegion As New Region(NewZoneRect)
         Dim bb As SolidBrush = New SolidBrush(Color.Black)
 
