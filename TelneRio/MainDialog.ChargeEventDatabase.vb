@@ -137,9 +137,9 @@ Partial Public Class MainDialog
             g.DrawString(sCurrentTabName, Me.tabContain.Font, B, cornerRect, tabSize)
         Else
             B = New System.Drawing.SolidBrush(Color.Black)
-            ' MAX_CHARGER_SLOTS is used as a pixel margin here. With bounds (0,2,80,20) the black
-            ' fill covers (0,-8,80,30), 10 px above the tab and 10 px taller.
-            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - MAX_CHARGER_SLOTS, e.Bounds.Width, e.Bounds.Height + MAX_CHARGER_SLOTS)
+            ' With bounds (0,2,80,20) the black fill covers (0,-8,80,30), 10 px above the tab and
+            ' 10 px taller.
+            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - 10, e.Bounds.Width, e.Bounds.Height + 10)
             g.FillRectangle(B, CornerRectwoOne)
             B = New System.Drawing.SolidBrush(Color.Orange)
             g.DrawString(sCurrentTabName, Me.tabContain.Font, B, cornerRect, tabSize)
@@ -197,7 +197,7 @@ Partial Public Class MainDialog
         If ActiveChargeChargeTabContain.SelectedIndex = e.Index Then
             B = New System.Drawing.SolidBrush(Color.Orange)
             'Only resize selected tab
-            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - MAX_CHARGER_SLOTS, e.Bounds.Width, e.Bounds.Height + MAX_CHARGER_SLOTS)
+            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - 10, e.Bounds.Width, e.Bounds.Height + 10)
             'Fill the tab with the selection color
             g.FillRectangle(B, CornerRectwoOne)
             B = New System.Drawing.SolidBrush(Color.Black)
