@@ -111,38 +111,38 @@ Partial Public Class MainDialog
         'This code is used to color the tab in OrangeRed to help identify the selection
         'Change the tab color and reisng the selection
         Dim B As Brush
-        Dim cornerRect As RectangleF
-        Dim CornerRectwoOne As RectangleF
+        Dim textRect As RectangleF
+        Dim fillRect As RectangleF
         Dim g As Graphics = e.Graphics
 
-        'Size of the tab
-        Dim tabSize As New StringFormat
+        'Layout of the tab text
+        Dim textFormat As New StringFormat
 
         Dim TabPg As TabPage = Me.tabContain.TabPages(e.Index)
 
         ' Text is drawn 2 px lower and 2 px shorter than the tab, centred across its width.
-        cornerRect = New RectangleF(e.Bounds.X, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height - 2)
-        tabSize.Alignment = StringAlignment.Center
+        textRect = New RectangleF(e.Bounds.X, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height - 2)
+        textFormat.Alignment = StringAlignment.Center
 
 
         Dim sCurrentTabName As String = TabPg.Text
         If tabContain.SelectedIndex = e.Index Then
             B = New System.Drawing.SolidBrush(Color.Orange)
             'Only resize selected tab
-            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - 2, e.Bounds.Width, e.Bounds.Height + 2)
+            fillRect = New RectangleF(e.Bounds.X, e.Bounds.Y - 2, e.Bounds.Width, e.Bounds.Height + 2)
             'Fill the tab with the selection color
-            g.FillRectangle(B, CornerRectwoOne)
+            g.FillRectangle(B, fillRect)
             B = New System.Drawing.SolidBrush(Color.Black)
             'Make size the same
-            g.DrawString(sCurrentTabName, Me.tabContain.Font, B, cornerRect, tabSize)
+            g.DrawString(sCurrentTabName, Me.tabContain.Font, B, textRect, textFormat)
         Else
             B = New System.Drawing.SolidBrush(Color.Black)
             ' With bounds (0,2,80,20) the black fill covers (0,-8,80,30), 10 px above the tab and
             ' 10 px taller.
-            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - 10, e.Bounds.Width, e.Bounds.Height + 10)
-            g.FillRectangle(B, CornerRectwoOne)
+            fillRect = New RectangleF(e.Bounds.X, e.Bounds.Y - 10, e.Bounds.Width, e.Bounds.Height + 10)
+            g.FillRectangle(B, fillRect)
             B = New System.Drawing.SolidBrush(Color.Orange)
-            g.DrawString(sCurrentTabName, Me.tabContain.Font, B, cornerRect, tabSize)
+            g.DrawString(sCurrentTabName, Me.tabContain.Font, B, textRect, textFormat)
         End If
 
         Dim senderTabs As TabControl = CType(sender, TabControl)
@@ -186,30 +186,30 @@ Partial Public Class MainDialog
         Dim B As Brush
 
         Dim TabPg As TabPage = Me.ActiveChargeChargeTabContain.TabPages(e.Index)
-        Dim tabSize As New StringFormat
-        Dim cornerRect As RectangleF
-        Dim CornerRectwoOne As RectangleF
+        Dim textFormat As New StringFormat
+        Dim textRect As RectangleF
+        Dim fillRect As RectangleF
 
-        cornerRect = New RectangleF(e.Bounds.X, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height - 2)
-        tabSize.Alignment = StringAlignment.Center
+        textRect = New RectangleF(e.Bounds.X, e.Bounds.Y + 2, e.Bounds.Width, e.Bounds.Height - 2)
+        textFormat.Alignment = StringAlignment.Center
 
         Dim sCurrentTabName As String = TabPg.Text
         If ActiveChargeChargeTabContain.SelectedIndex = e.Index Then
             B = New System.Drawing.SolidBrush(Color.Orange)
             'Only resize selected tab
-            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y - 10, e.Bounds.Width, e.Bounds.Height + 10)
+            fillRect = New RectangleF(e.Bounds.X, e.Bounds.Y - 10, e.Bounds.Width, e.Bounds.Height + 10)
             'Fill the tab with the selection color
-            g.FillRectangle(B, CornerRectwoOne)
+            g.FillRectangle(B, fillRect)
             B = New System.Drawing.SolidBrush(Color.Black)
             'Make size the same
-            g.DrawString(sCurrentTabName, Me.ActiveChargeChargeTabContain.Font, B, cornerRect, tabSize)
+            g.DrawString(sCurrentTabName, Me.ActiveChargeChargeTabContain.Font, B, textRect, textFormat)
         Else
             B = New System.Drawing.SolidBrush(Color.Black)
-            CornerRectwoOne = New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
-            g.FillRectangle(B, CornerRectwoOne)
+            fillRect = New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height)
+            g.FillRectangle(B, fillRect)
             B = New System.Drawing.SolidBrush(Color.Orange)
             'Make size the same
-            g.DrawString(sCurrentTabName, Me.ActiveChargeChargeTabContain.Font, B, cornerRect, tabSize)
+            g.DrawString(sCurrentTabName, Me.ActiveChargeChargeTabContain.Font, B, textRect, textFormat)
         End If
 
         Dim tabControlArea As Rectangle = Me.ActiveChargeChargeTabContain.Bounds
