@@ -504,11 +504,11 @@ Partial Public Class MainDialog
                 If lstCharger.SelectedItem IsNot Nothing Then
                     Me.Cursor = Cursors.WaitCursor
 
-                    Dim delAlgPath As New AlgorithmSlotList
+                    Dim delAlgSlots As New AlgorithmSlotList
                     bProceed = True
                     bSettingDefault = False
 
-                    Dim algPath As String = ""
+                    Dim strNewDefAlg As String = ""
                     For Each item As String In lstCharger.SelectedItems
                         For Each alg As AlgorithmSlot In lastStatus.AlgorithmList
 
@@ -540,29 +540,29 @@ Partial Public Class MainDialog
                                         Else
                                             bSettingDefault = True
                                             bProceed = True
-                                            algPath = dlg.SelectedAlgorithm
+                                            strNewDefAlg = dlg.SelectedAlgorithm
                                         End If
                                     End If
                                 End If
 
-                                delAlgPath.Add(alg)
+                                delAlgSlots.Add(alg)
                             End If
                         Next
                     Next
 
                     If Not bProceed Then
                         Me.Cursor = Cursors.Default
-                        delAlgPath.Clear()
+                        delAlgSlots.Clear()
                     Else
                         statusApp.StopWork()
-                        programmerApp.RemoveAlgorithmsAsync(delAlgPath)
+                        programmerApp.RemoveAlgorithmsAsync(delAlgSlots)
 
                         ' Now we need to see if a default selection is set that we need to update
                         If bSettingDefault Then
                             Dim nNewSel As Integer
                             For nNewSel = 0 To lstCharger.Items.Count - 1
                                 Dim sItem As String = CStr(lstCharger.Items(nNewSel))
-                                If sItem = algPath Then
+                                If sItem = strNewDefAlg Then
                                     ' this is the item to select
                                     Dim slot As Integer = CInt(sItem.Substring(5, sItem.IndexOf("-v") - 5))
                                     Dim pr As ProgrammingResult = charger.SetDefaultAlgorithm(slot)
@@ -571,7 +571,7 @@ Partial Public Class MainDialog
                                         Exit For
                                     Else
                                         If CType(charger.Protocol, ModbusProtocol).IsLowMemoryValid(charger.Slave) AndAlso charger.Software.Major >= 3 Then
-                                            Dim strLowCase As String = algPath.ToLower()
+                                            Dim strLowCase As String = strNewDefAlg.ToLower()
                                             Dim nAlgSet As Integer = CInt(strLowCase.Substring(5, strLowCase.IndexOf("-v") - 5))
                                             Dim strNum As String = Strings.Right(strLowCase, strLowCase.Length - strLowCase.IndexOf("-v"))
                                             Dim vAlgId As String() = Split(strNum, ".")
