@@ -574,10 +574,10 @@ Partial Public Class MainDialog
                                             Dim strLowCase As String = strNewDefAlg.ToLower()
                                             Dim nAlgSet As Integer = CInt(strLowCase.Substring(5, strLowCase.IndexOf("-v") - 5))
                                             Dim strNum As String = Strings.Right(strLowCase, strLowCase.Length - strLowCase.IndexOf("-v"))
-                                            Dim vAlgId As String() = Split(strNum, ".")
-                                            Dim strMajor As String = Strings.Right(vAlgId(0), vAlgId(0).Length - 2)
+                                            Dim vAlgVer As String() = Split(strNum, ".")
+                                            Dim strMajor As String = Strings.Right(vAlgVer(0), vAlgVer(0).Length - 2)
                                             Dim major As Integer = Convert.ToInt32(strMajor)
-                                            Dim minor As Integer = Convert.ToInt32(vAlgId(1))
+                                            Dim minor As Integer = Convert.ToInt32(vAlgVer(1))
                                             Dim dt As DateTime = DateTime.Now
                                             pr = CType(charger, QuiqCharger).SetAlgSystemEvent(dt, lastStatus.nLastSystemEvent, lastStatus.nLastChargeEvent, nAlgSet, major, minor)
                                             If pr <> ProgrammingResult.None Then
@@ -632,8 +632,8 @@ Partial Public Class MainDialog
     Private Sub UpdateSelAlgInfo()
         Try
             If lstCharger.SelectedItem IsNot Nothing Then
-                Dim strTemp As String = CStr(lstCharger.SelectedItem).ToLower()
-                Dim nSel As Integer = CInt(strTemp.Substring(5, strTemp.IndexOf("-v") - 5))
+                Dim strSelAlg As String = CStr(lstCharger.SelectedItem).ToLower()
+                Dim nSel As Integer = CInt(strSelAlg.Substring(5, strSelAlg.IndexOf("-v") - 5))
                 Dim AlgIdent As AlgoIdent = AlgoIdent.GetSingleton
             End If
         Catch ex As Exception
@@ -650,14 +650,14 @@ Partial Public Class MainDialog
     ' Sets the algorithm from the charger list as the selected one 
     Private Sub picUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picUp.Click
         If lstCharger.SelectedItem IsNot Nothing Then
-            Dim strTemp As String = CStr(lstCharger.SelectedItem).ToLower()
-            Dim nSel As Integer = CInt(strTemp.Substring(5, strTemp.IndexOf("-v") - 5))
-            Dim strNum As String = Strings.Right(strTemp, strTemp.Length - strTemp.IndexOf("-v"))
-            Dim vAlgId As String() = Split(strNum, ".")
-            Dim strMajor As String = Strings.Right(vAlgId(0), vAlgId(0).Length - 2)
+            Dim strSelAlg As String = CStr(lstCharger.SelectedItem).ToLower()
+            Dim nSel As Integer = CInt(strSelAlg.Substring(5, strSelAlg.IndexOf("-v") - 5))
+            Dim strNum As String = Strings.Right(strSelAlg, strSelAlg.Length - strSelAlg.IndexOf("-v"))
+            Dim vAlgVer As String() = Split(strNum, ".")
+            Dim strMajor As String = Strings.Right(vAlgVer(0), vAlgVer(0).Length - 2)
             Try
                 Dim major As Integer = Convert.ToInt32(strMajor)
-                Dim minor As Integer = Convert.ToInt32(vAlgId(1))
+                Dim minor As Integer = Convert.ToInt32(vAlgVer(1))
                 Dim pr As ProgrammingResult
                 Me.Cursor = Cursors.WaitCursor
                 pr = charger.SetDefaultAlgorithm(nSel)
