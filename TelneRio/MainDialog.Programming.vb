@@ -466,11 +466,11 @@ Partial Public Class MainDialog
                             strUploadList.Clear()
                         Else
 
-                            Dim m_segfile As New EncFileList
-                            m_segfile.ReadENCs(strUploadList)
+                            Dim encFiles As New EncFileList
+                            encFiles.ReadENCs(strUploadList)
 
                             statusApp.StopWork()
-                            programmerApp.ProgramEncFileAsync(m_segfile)
+                            programmerApp.ProgramEncFileAsync(encFiles)
 
                         End If
                     End If
