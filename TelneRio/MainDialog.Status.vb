@@ -74,7 +74,7 @@ Partial Public Class MainDialog
             If(lastStatus.ChargerState <> ChargerStatus.ChargerConnect.NoCharger, QuiqCharger.LightActionSelection.LightOn, QuiqCharger.LightActionSelection.LightOff), _
             If(lastStatus.nChgFltPattern <> 0, QuiqCharger.LightActionSelection.LightOn, QuiqCharger.LightActionSelection.LightOff))
 
-        Dim rgbSAState As AlgMemReportType
+        Dim algMemState As AlgMemReportType
 
         Dim statusString As String = lastStatus.ToString
         Dim statusDescription As String = ""
@@ -224,14 +224,14 @@ Partial Public Class MainDialog
                 Next
             End If
         End If
-        rgbSAState = AlgMemReportType.AlgOK
+        algMemState = AlgMemReportType.AlgOK
         ' charger must be a QuiqCharger here or the cast throws. During an upload the memory check
         ' is skipped and reported as OK.
         If CType(charger, QuiqCharger).IsRunningUpload Then
-            rgbSAState = AlgMemReportType.AlgOK
+            algMemState = AlgMemReportType.AlgOK
             Trace.WriteLine("Skipped Algorithm Good Flag Check")
         Else
-            rgbSAState = CheckAlgMemory()
+            algMemState = CheckAlgMemory()
 
         End If
 
@@ -248,7 +248,7 @@ Partial Public Class MainDialog
         ElseIf lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerCommunicating Then
             pictBoxDownload.Image = m_iconList.Images(IconSelection.HourGlass)
             lbDownload.Text = "Receiving data from charger..."
-        ElseIf rgbSAState = AlgMemReportType.AlgOK Then
+        ElseIf algMemState = AlgMemReportType.AlgOK Then
             If lastStatus.ChargerState = ChargerStatus.ChargerConnect.ChargerTethered Then
                 pictBoxDownload.Image = m_iconList.Images(IconSelection.HardStop)
                 lbDownload.Text = "Software Corrupt!  Reload software."
@@ -256,7 +256,7 @@ Partial Public Class MainDialog
                 pictBoxDownload.Image = m_iconList.Images(IconSelection.CheckIt)
                 lbDownload.Text = "Software and Algorithms OK."
             End If
-        ElseIf rgbSAState = AlgMemReportType.AlgMemCorrupt Then
+        ElseIf algMemState = AlgMemReportType.AlgMemCorrupt Then
             pictBoxDownload.Image = m_iconList.Images(IconSelection.HardStop)
             lbDownload.Text = "Algorithm(s) Corrupt!  Remove and reload algorithm(s)."
         Else
