@@ -404,7 +404,7 @@ Partial Public Class MainDialog
     Private Sub AutomaticToolStripMenuItem_Click(ByVal sender As System.Object, e As System.EventArgs) Handles AutoUploadDBToolStripMenuItem.Click
         '-- Disclaimer for Online database in case a database catastrophy.
         Dim disclaimer As Boolean
-        Dim AutoUpload As String
+        Dim DisclaimerName As String
         Dim reg As Microsoft.Win32.RegistryKey
         Dim regKey As Microsoft.Win32.RegistryKey
 
@@ -412,15 +412,15 @@ Partial Public Class MainDialog
 
         Dim keyvalue = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
 
-        AutoUpload = "OnlineDBDisclaimer"
+        DisclaimerName = "OnlineDBDisclaimer"
 
         regKey = reg.OpenSubKey(keyvalue, True)
 
         disclaimer = False
 
         ' A missing value counts as not yet accepted, so the disclaimer is shown.
-        If Not IsNothing(regKey.GetValue(AutoUpload)) Then
-            disclaimer = CType(regKey.GetValue(AutoUpload), Boolean)
+        If Not IsNothing(regKey.GetValue(DisclaimerName)) Then
+            disclaimer = CType(regKey.GetValue(DisclaimerName), Boolean)
         Else
             disclaimer = False
         End If
@@ -433,8 +433,8 @@ Partial Public Class MainDialog
         ' The flag is read again after the disclaimer dialog, so a value written while it was open
         ' takes effect. Automatic upload is switched on only if the stored flag now converts to
         ' True. Text other than True or False makes CType throw.
-        If Not IsNothing(regKey.GetValue(AutoUpload)) Then
-            disclaimer = CType(regKey.GetValue(AutoUpload), Boolean)
+        If Not IsNothing(regKey.GetValue(DisclaimerName)) Then
+            disclaimer = CType(regKey.GetValue(DisclaimerName), Boolean)
         Else
             disclaimer = False
         End If
