@@ -100,10 +100,10 @@ Module QuiQProgrammer
                 Dim Key As RegistryKey
                 Dim SubKey As String = "SOFTWARE\\TorvaNo Technologies Corp.\\QuiQChargeTracking"
                 Dim ValueName As String = "OnlineDBDisclaimer"
-                Dim cu As RegistryKey = Registry.LocalMachine
+                Dim localMachine As RegistryKey = Registry.LocalMachine
 
                 ' Open the subKey, creating it on a first start.
-                Key = cu.CreateSubKey(SubKey)
+                Key = localMachine.CreateSubKey(SubKey)
                 Dim DontShowDisclaimerAgain As Boolean = False
                 ' A missing registry value counts as False.
                 If Not IsNothing(Key.GetValue(ValueName)) Then
