@@ -169,8 +169,7 @@ Partial Public Class MainDialog
             If r = MsgBoxResult.Cancel Then
                 Return False
             ElseIf r = MsgBoxResult.Yes Then
-                Dim bRetVal As Boolean = ExportExistingDatabase()
-                If bRetVal = False Then
+                If ExportExistingDatabase() = False Then
                     MsgBox("Error saving database file, aborting.  Database not cleared.", MsgBoxStyle.Critical, "Database Save Error")
                     Return False
                 End If
@@ -616,8 +615,6 @@ Partial Public Class MainDialog
 
     Private Function ExportExistingDatabase() As Boolean
 
-        Dim bRetVal As Boolean = False
-
         Dim strName As String = ""
         Dim dDateTime As Date = System.DateTime.Now
         ' The stamp is yyyyMMdd-HHmmss, zero padded; for example 9:05:07 gives the time part
@@ -628,9 +625,7 @@ Partial Public Class MainDialog
 
         ' The name has no folder or extension; SaveDatabase decides where it goes. Its result is
         ' what ClearAllData uses to decide whether clearing may go ahead.
-        bRetVal = m_db.SaveDatabase(strName)
-
-        Return bRetVal
+        Return m_db.SaveDatabase(strName)
 
     End Function
 
