@@ -4,11 +4,7 @@ Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.IO
 
-#If CONFIG = "Debug" Then
 Partial Public Class MainDialog
-#Else
-Partial Public Class MainDialog
-#End If
     Inherits System.Windows.Forms.Form
 
     Private Sub SetChargeGroupHeadingsActive(ByVal bActive As Boolean, Optional ByVal status As ChargerStatus = Nothing)
