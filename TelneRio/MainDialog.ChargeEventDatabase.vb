@@ -77,12 +77,12 @@ Partial Public Class MainDialog
 
             ChargeEventStruct = m_db.GetChargeEventRecordStruct(serialNumber, CInt(strcheck))
             If Not IsNothing(ChargeEventStruct) Then
-                Dim chargerSummary2 As New frmChargerSummary()
-                chargerSummary2.InitializeValue(serialNumber, ChargeEventStruct)
-                chargerSummary2.ShowDialog()
+                Dim chargerSummary As New frmChargerSummary()
+                chargerSummary.InitializeValue(serialNumber, ChargeEventStruct)
+                chargerSummary.ShowDialog()
                 ' A form shown with ShowDialog is not disposed when it closes, so it is disposed
                 ' here.
-                chargerSummary2.Dispose()
+                chargerSummary.Dispose()
             End If
         Else
             MsgBox("No Charge Summary to display.  Please select 'File/Receive Charge Event' to receive Charge Events from Charger", MsgBoxStyle.Exclamation)
