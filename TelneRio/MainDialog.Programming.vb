@@ -68,16 +68,16 @@ Partial Public Class MainDialog
             Dim file As String
 
             For Each file In files
-                Dim strParshedFileName As String = IO.Path.GetFileName(file)
+                Dim strFileName As String = IO.Path.GetFileName(file)
 
                 Dim fi As New EncFile
 
-                If fi.ReadENC(path.TrimEnd("\"c) + "\" + strParshedFileName) Then
+                If fi.ReadENC(path.TrimEnd("\"c) + "\" + strFileName) Then
 
                     If fi.Software.Count > 0 Then
-                        softwareList.Add(strParshedFileName)
+                        softwareList.Add(strFileName)
                     ElseIf fi.Algorithm.Count > 0 Then
-                        algList.Add(strParshedFileName)
+                        algList.Add(strFileName)
                     End If
 
                 End If
