@@ -87,7 +87,7 @@ Partial Public Class MainDialog
 
 
         ' The charge event tab is updated before the state switch below, for every state.
-        SetEnChargeEventDatabaseTap(lastStatus.ChargerState)
+        SetEnChargeEventDatabaseTab(lastStatus.ChargerState)
 
         Select Case lastStatus.ChargerState
             Case ChargerStatus.ChargerConnect.ChargerConnected
@@ -399,7 +399,7 @@ Partial Public Class MainDialog
         End If
     End Sub
 
-    Private Sub SetEnChargeEventDatabaseTap(ByVal connectStatus As ChargerStatus.ChargerConnect)
+    Private Sub SetEnChargeEventDatabaseTab(ByVal connectStatus As ChargerStatus.ChargerConnect)
         If connectStatus = ChargerStatus.ChargerConnect.ChargerConnected Then
             ' And evaluates both sides, so IsLowMemoryValid is always queried. User mode gets the
             ' summary only when the major version is 3 or higher, whereas non-User modes always see
