@@ -53,12 +53,12 @@ Partial Public Class MainDialog
 
     Private Sub lstCharger_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstCharger.KeyDown
 
-        ' KeyCode 17 is the Ctrl key and 65 is the A key (under Mono KeyValue also carries the
-        ' modifier bits). Ctrl+A is noted on key down, and the list is selected on key up.
-        If e.KeyCode = 17 Then
+        ' KeyCode is tested because under Mono KeyValue also carries the modifier bits. Ctrl+A is
+        ' noted on key down, and the list is selected on key up.
+        If e.KeyCode = Keys.ControlKey Then
             m_bCtrlChargerDown = True
         End If
-        If m_bCtrlChargerDown = True AndAlso e.KeyCode = 65 Then
+        If m_bCtrlChargerDown = True AndAlso e.KeyCode = Keys.A Then
             m_bChargerAll = True
         End If
 
@@ -68,7 +68,7 @@ Partial Public Class MainDialog
 
         ' The flag is cleared before selecting, so one Ctrl+A press selects the whole list only
         ' once.
-        If m_bCtrlChargerDown = True AndAlso e.KeyValue = 17 Then
+        If m_bCtrlChargerDown = True AndAlso e.KeyValue = Keys.ControlKey Then
             m_bCtrlChargerDown = False
         End If
         If m_bChargerAll = True Then
@@ -87,10 +87,10 @@ Partial Public Class MainDialog
 
     Private Sub lstAlgorithm_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstAlgorithm.KeyDown
 
-        If e.KeyCode = 17 Then
+        If e.KeyCode = Keys.ControlKey Then
             m_bCtrlAlgorithmDown = True
         End If
-        If m_bCtrlAlgorithmDown = True AndAlso e.KeyCode = 65 Then
+        If m_bCtrlAlgorithmDown = True AndAlso e.KeyCode = Keys.A Then
             m_bAlgorithmAll = True
         End If
 
@@ -98,7 +98,7 @@ Partial Public Class MainDialog
 
     Private Sub lstAlgorithm_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstAlgorithm.KeyUp
 
-        If m_bCtrlAlgorithmDown = True AndAlso e.KeyValue = 17 Then
+        If m_bCtrlAlgorithmDown = True AndAlso e.KeyValue = Keys.ControlKey Then
             m_bCtrlAlgorithmDown = False
         End If
         If m_bAlgorithmAll = True Then
@@ -877,7 +877,7 @@ Partial Public Class MainDialog
 
 
     'checking for the charger software version
-    Private Sub CheckTap(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs)
+    Private Sub CheckTab(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs)
         ' Choosing the charge events tab sends the user back to the status tab when the charger
         ' fails the low-memory check or runs software below major version 3.
         If (Not (Charger.Protocol.IsLowMemoryValid(Charger.Slave)) = True Or Charger.Software.Major < 3) And e.TabPage.Text = tpChargeEvents.Text Then
